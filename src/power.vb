@@ -12,8 +12,10 @@ Public Module power
     Public con As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\resouce.gl;Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD")
 #End Region
 
+#If Not STUBS Then
     Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
     Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+#End If
     Public use_time As Integer
     Public is_reg As Boolean = False
     Public init_ok As Boolean = False '初始化ok

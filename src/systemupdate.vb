@@ -16,6 +16,7 @@ Public Class systemupdate
     Dim m_nodelist As XmlNodeList
 
 
+#If Not STUBS Then
     Private Declare Function GetPrivateProfileString Lib "kernel32" _
        Alias "GetPrivateProfileStringA" _
        (ByVal lpApplicationName As String, _
@@ -33,6 +34,7 @@ Public Class systemupdate
          ByVal lpString As String, _
          ByVal lpFileName As String) _
          As Integer
+#End If
 
     Function GetINI(ByVal Section As String, _
            ByVal AppName As String, _

@@ -1,0 +1,7 @@
+Namespace My
+    Partial Friend Class MyApplication
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.网站数据导入工具.systemupdate
+        End Sub
+    End Class
+End Namespace
