@@ -1,0 +1,68 @@
+Public Class AccessTests
+
+    Public Shared Function SourceFile() As String
+        Return NewDatabase(IO.Path.Combine(Folder("access_source"), "shop.mdb"),
+            "create table goods (id integer primary key, title char(50), price real, made datetime, note text)",
+            "insert into goods values (1, 'pen', 1.5, '2012-03-04 00:00:00', 'blue')",
+            "insert into goods values (2, 'ink', 7.25, '2012-05-06 00:00:00', 'black')",
+            "insert into goods values (3, 'pad', 3, '2012-07-08 00:00:00', 'it''s')",
+            "create table clients (code integer, name varchar(20))",
+            "insert into clients values (10, 'Li')")
+    End Function
+
+    Private Shared Function ConnectedMain(ByVal path As String) As main
+        Dim frm As main = StartedMain()
+        frm.access.Checked = True
+        PickFile(frm.database, path)
+        Handler(frm, "连接_Click")
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub ConnectShowsEveryTableWithItsFields()
+        Dim frm As main = ConnectedMain(SourceFile())
+        Assert.Equal(New String() {"clients:code,name", "goods:id*,title,price,made,note"}, TreeTables(frm.tv_data).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ClickingATableShowsItsRowsAndAConditionFiltersThem()
+        Dim frm As main = ConnectedMain(SourceFile())
+        frm.tv_data.SelectedNode = FindNode(frm.tv_data, "goods")
+        Assert.Equal("goods", ImportHelpers.nowTable)
+        Assert.Equal(3, data_all.dtdata.Rows.Count)
+        Assert.Same(data_all.dtdata, frm.DataGridView1.DataSource)
+        frm.tj.Text = "price > 2"
+        Handler(frm, "Button2_Click")
+        Assert.Equal(New Object() {2L, 3L}, data_all.dtdata.Rows.Cast(Of DataRow)().Select(Function(r) r("id")).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ExportCopiesEveryRowMappedWithTheFixedValue()
+        Dim source As String = SourceFile()
+        Dim target As String = NewDatabase(IO.Path.Combine(Folder("access_target"), "site.mdb"),
+            "create table products (pid integer primary key, name text, cost real, remark text, memo text)")
+        Dim frm As main = ConnectedMain(source)
+        frm.tv_data.SelectedNode = FindNode(frm.tv_data, "goods")
+        Using dlg As New dlg_out()
+            dlg.Show()
+            dlg.access.Checked = True
+            PickFile(dlg.database, target)
+            Handler(dlg, "连接_Click")
+            dlg.tv_data.SelectedNode = FindNode(dlg.tv_data, "products")
+            Handler(dlg, "Button3_Click")
+            Dim map As New Dictionary(Of String, String) From {{"id", "pid"}, {"title", "name"}, {"price", "cost"}, {"note", "memo"}}
+            For Each r As DataRow In data_all.dt_out.Rows
+                If map.ContainsKey(r("field1")) Then r("field2") = map(r("field1")) Else r("select") = False
+            Next
+            Dim fixedRow As DataRow = data_all.dt_out.Select("field1 = 'made'")(0)
+            fixedRow("select") = True
+            fixedRow("field2") = "remark"
+            fixedRow("fieldValue") = "imported"
+            Dim boxes As List(Of String) = ClosingMessageBoxes(Sub() Handler(dlg, "Button1_Click"))
+            Assert.Equal(New String() {"提示"}, boxes.ToArray())
+        End Using
+        Assert.Equal(New String() {"1|pen|1.5|imported|blue", "2|ink|7.25|imported|black", "3|pad|3|imported|it""s"},
+                     Rows(target, "select pid, name, cost, remark, memo from products order by pid").ToArray())
+    End Sub
+
+End Class
