@@ -48,6 +48,18 @@ Module TestHelpers
         Return started
     End Function
 
+    Private sqlServer As TdsServer
+    Public ReadOnly SqlServerFolder As String = Folder("mssql")
+
+    ' The SQL Server stand-in over SqlServerFolder, started once; its address for the forms' 主机.
+    Public Function SqlServerAddress() As String
+        If sqlServer Is Nothing Then
+            sqlServer = New TdsServer(SqlServerFolder, 0)
+            sqlServer.Start()
+        End If
+        Return "127.0.0.1," & sqlServer.Port
+    End Function
+
     Public Function Folder(ByVal name As String) As String
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "data_import_tests", name)
         If Directory.Exists(path) Then Directory.Delete(path, True)

@@ -1,0 +1,92 @@
+Public Class SqlServerTests
+
+    Private Shared Function ShopDatabase() As String
+        Return NewDatabase(IO.Path.Combine(SqlServerFolder, "shop.db"),
+            "create table goods (id integer primary key, title nvarchar(50), price real, note text)",
+            "insert into goods values (1, 'pen', 1.5, 'blue')",
+            "insert into goods values (2, 'ink', 7.25, null)",
+            "insert into goods values (3, 'pad', 3, 'it''s')",
+            "create table clients (code int, name varchar(20))",
+            "create view cheap as select id, title from goods where price < 5")
+    End Function
+
+    Private Shared Function ConnectedMain() As main
+        ShopDatabase()
+        Dim frm As main = StartedMain()
+        frm.sql2005.Checked = True
+        frm.ip.Text = SqlServerAddress()
+        frm.database.DataSource = Nothing
+        Handler(frm, "database_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        frm.database.SelectedValue = "shop"
+        Handler(frm, "连接_Click")
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub ConnectListsTheDatabasesAndShowsTablesViewsAndFields()
+        Dim frm As main = ConnectedMain()
+        Assert.Contains("shop", frm.database.Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("name"))))
+        Assert.Equal(New String() {"cheap:id,title", "clients:code,name", "goods:id*,title,price,note"}, TreeTables(frm.tv_data).ToArray())
+        Dim goods As DataTable = data_all.ds_data1.Tables("goods")
+        Assert.Equal("nvarchar", goods.Rows(1)("Type"))
+        Assert.Equal("100", goods.Rows(1)("Len").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub ClickingATableShowsItsRowsAndAConditionFiltersThem()
+        Dim frm As main = ConnectedMain()
+        frm.tv_data.SelectedNode = FindNode(frm.tv_data, "goods")
+        Assert.Equal(New String() {"1|pen|1.5|blue", "2|ink|7.25|", "3|pad|3|it's"},
+                     data_all.dtdata.Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray)).ToArray())
+        frm.tj.Text = "note like '%''%'"
+        Handler(frm, "Button2_Click")
+        Assert.Equal(New Object() {3L}, data_all.dtdata.Rows.Cast(Of DataRow)().Select(Function(r) r("id")).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ExportFromAccessIntoSqlServerInsertsEveryRow()
+        Dim source As String = AccessTests.SourceFile()
+        NewDatabase(IO.Path.Combine(SqlServerFolder, "site.db"), "create table products (pid integer primary key, name nvarchar(20), cost float, remark ntext)")
+        Dim frm As main = StartedMain()
+        frm.access.Checked = True
+        PickFile(frm.database, source)
+        Handler(frm, "连接_Click")
+        frm.tv_data.SelectedNode = FindNode(frm.tv_data, "goods")
+        Using dlg As New dlg_out()
+            dlg.Show()
+            dlg.sql2005.Checked = True
+            dlg.ip.Text = SqlServerAddress()
+            Handler(dlg, "database_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+            dlg.database.SelectedValue = "site"
+            Handler(dlg, "连接_Click")
+            dlg.tv_data.SelectedNode = FindNode(dlg.tv_data, "products")
+            Assert.Equal(New Object() {"pid", "name", "cost", "remark"}, dlg.column_new_field.Items.Cast(Of Object)().ToArray())
+            Dim map As New Dictionary(Of String, String) From {{"id", "pid"}, {"title", "name"}, {"price", "cost"}}
+            For Each r As DataRow In data_all.dt_out.Rows
+                If map.ContainsKey(r("field1")) Then r("field2") = map(r("field1")) Else r("select") = False
+            Next
+            Dim fixedRow As DataRow = data_all.dt_out.Select("field1 = 'note'")(0)
+            fixedRow("select") = True
+            fixedRow("field2") = "remark"
+            fixedRow("fieldValue") = "from access"
+            ClosingMessageBoxes(Sub() Handler(dlg, "Button1_Click"))
+        End Using
+        Assert.Equal(New String() {"1|pen|1.5|from access", "2|ink|7.25|from access", "3|pad|3|from access"},
+                     Rows(IO.Path.Combine(SqlServerFolder, "site.db"), "select pid, name, cost, remark from products order by pid").ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub QueryAppendsToATableOfTheSameName()
+        ShopDatabase()
+        Dim sql05 As New clsMssql2005()
+        sql05.ip = SqlServerAddress()
+        sql05.username = "sa"
+        sql05.password = ""
+        Dim ds As New DataSet()
+        sql05.Query(ds, "select * from goods where id = 1", "shop", "t")
+        Dim t As DataTable = sql05.Query(ds, "select * from goods where id > 1", "shop", "t")
+        Assert.Same(ds.Tables("t"), t)
+        Assert.Equal(3, t.Rows.Count)
+    End Sub
+
+End Class

@@ -1,0 +1,89 @@
+Imports System.Net
+Imports System.Reflection
+Imports System.Threading
+
+' The update check, update.exe's reading and writing of set.ini, the trial count and the
+' registration codes.
+Public Class UpdateTests
+
+    ' Serves body once at http://127.0.0.1:<port>/ and returns that address.
+    Private Shared Function ServeOnce(ByVal body As Byte()) As String
+        Dim port As Integer = New Random().Next(20000, 40000)
+        Dim listener As New HttpListener()
+        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        listener.Start()
+        ThreadPool.QueueUserWorkItem(Sub()
+                                         Dim context As HttpListenerContext = listener.GetContext()
+                                         context.Response.ContentLength64 = body.Length
+                                         context.Response.OutputStream.Write(body, 0, body.Length)
+                                         context.Response.Close()
+                                         listener.Stop()
+                                     End Sub)
+        Return "http://127.0.0.1:" & port & "/"
+    End Function
+
+    <Fact>
+    Public Sub DownFileSavesTheWholeFileAndMovesTheProgressBar()
+        Dim body As Byte() = Text.Encoding.UTF8.GetBytes("<UPDATE><copyright>20200101</copyright>" & New String("x"c, 5000) & "</UPDATE>")
+        Dim file As String = IO.Path.Combine(Folder("download"), "copyright.xml")
+        power.DownFile(ServeOnce(body) & "copyright.xml", file)
+        Assert.Equal(body, IO.File.ReadAllBytes(file))
+        Dim bar As New ProgressBar()
+        power.DownFile(ServeOnce(body) & "copyright.xml", file, bar)
+        Assert.Equal(body.Length, bar.Value)
+        Assert.Equal(body.Length, bar.Maximum)
+    End Sub
+
+    <Fact>
+    Public Sub GetIniAndWriteIniReadAndWriteTheIniFile()
+        Dim ini As String = IO.Path.Combine(Folder("ini"), "set.ini")
+        IO.File.WriteAllText(ini, "[SYSTEM]" & vbLf & "copyright = 20120101" & vbLf & vbLf & "[UPDATE]" & vbLf & "url=http://127.0.0.1:8080/" & vbLf)
+        Assert.Equal("20120101", power.GetINI("SYSTEM", "copyright", "", ini))
+        Assert.Equal("none", power.GetINI("SYSTEM", "missing", "none", ini))
+        Assert.Equal("none", power.GetINI("OTHER", "copyright", "none", ini))
+        power.WriteINI("SYSTEM", "copyright", "20130101", ini)
+        power.WriteINI("SYSTEM", "name", "tool", ini)
+        power.WriteINI("NEW", "key", "value", ini)
+        Assert.Equal(New String() {"20130101", "tool", "value", "http://127.0.0.1:8080/"},
+                     {power.GetINI("SYSTEM", "copyright", "", ini), power.GetINI("SYSTEM", "name", "", ini), power.GetINI("NEW", "key", "", ini), power.GetINI("UPDATE", "url", "", ini)})
+    End Sub
+
+    <Fact>
+    Public Sub TheUpdaterReadsAndRewritesTheCopyrightOfSetIni()
+        Dim ini As String = IO.Path.Combine(Folder("updater"), "set.ini")
+        IO.File.Copy(IO.Path.Combine(Application.StartupPath, "set.ini"), ini)
+        Dim updater As Object = Assembly.LoadFrom(IO.Path.Combine(Application.StartupPath, "update.exe")).CreateInstance("网站数据导入工具.systemupdate")
+        Assert.Equal("http://127.0.0.1:8080/", updater.GetINI("UPDATE", "url", "", ini))
+        updater.WriteINI("SYSTEM", "copyright", "20200101", ini)
+        Assert.Equal("20200101", updater.GetINI("SYSTEM", "copyright", "", ini))
+        Assert.Equal("20200101", power.GetINI("SYSTEM", "copyright", "", ini))
+    End Sub
+
+    <Fact>
+    Public Sub CheckRegCountsTheStartsFromZero()
+        Dim key As String = "Software\renvezo_data_import"
+        Dim before As String = reg.ReadregNum()
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(key, False)
+        Try
+            Using frm As New Form()
+                For start As Integer = 0 To 9
+                    reg.check_reg(frm)
+                    Assert.Equal(CStr(start), reg.DeText(reg.ReadregNum(), "YOUR_REG_KEY"))
+                    Assert.False(power.is_reg)
+                Next
+            End Using
+        Finally
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(key, False)
+            If before <> "" Then Microsoft.Win32.Registry.CurrentUser.CreateSubKey(key).SetValue("belvonex", before)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MachineCodesRoundTripLowerCased()
+        Dim code As String = reg.EnText("BFEBFBFF000906EA", "1981423")
+        Assert.Matches("^[0-9A-F]+$", code)
+        Assert.NotEqual(code, reg.EnText("BFEBFBFF000906EA", "YOUR_REG_KEY"))
+        Assert.Equal("bfebfbff000906ea", reg.DeText(code, "1981423"))
+    End Sub
+
+End Class
