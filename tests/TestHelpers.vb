@@ -38,11 +38,12 @@ Module TestHelpers
 
     Private started As main
 
-    ' The program's main window, started once as the program starts it (main_Load runs once).
+    ' The program's main window, started once as the program starts it (main_Load runs once). An
+    ' update offer from a server that happens to answer at set.ini's url is declined.
     Public Function StartedMain() As main
         If started Is Nothing Then
             started = New main()
-            started.Show()
+            ClosingMessageBoxes(Sub() started.Show())
             Application.DoEvents()
         End If
         Return started
