@@ -248,11 +248,21 @@ Namespace Global.System.Data.OleDb
             Return New SqliteParameter()
         End Function
 
-        ' OleDb ignores parameter names and binds in order, so the names are dropped.
+        ' OleDb ignores parameter names and binds in order, so the names are dropped. As Jet
+        ' converts a value into its column's type, a text bound to a date column of an insert is
+        ' stored as a date.
         Private Function Bound() As SqliteCommand
             sqlite.Connection = oleDbConnection.Inner
-            For Each p As SqliteParameter In sqlite.Parameters
+            Dim insert As Match = Regex.Match(sqlite.CommandText, "^\s*insert\s+into\s+(\S+)\s*\(([^)]*)\)", RegexOptions.IgnoreCase)
+            Dim columns As String() = If(insert.Success, insert.Groups(2).Value.Split(","c), New String() {})
+            Dim types As DataTable = If(insert.Success, oleDbConnection.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, insert.Groups(1).Value, Nothing}), Nothing)
+            For i As Integer = 0 To sqlite.Parameters.Count - 1
+                Dim p As SqliteParameter = sqlite.Parameters(i)
                 p.ParameterName = Nothing
+                If i < columns.Length AndAlso TypeOf p.Value Is String AndAlso types.Select("COLUMN_NAME = '" & columns(i).Trim().Replace("'", "''") & "' and DATA_TYPE = 7").Length > 0 Then
+                    p.Value = Date.Parse(CStr(p.Value))
+                    p.DbType = DbType.DateTime
+                End If
             Next
             Return sqlite
         End Function

@@ -40,7 +40,7 @@ Public Class AccessTests
     Public Sub ExportCopiesEveryRowMappedWithTheFixedValue()
         Dim source As String = SourceFile()
         Dim target As String = NewDatabase(IO.Path.Combine(Folder("access_target"), "site.mdb"),
-            "create table products (pid integer primary key, name text, cost real, remark text, memo text)")
+            "create table products (pid integer primary key, name text, cost real, memo text, made datetime)")
         Dim frm As main = ConnectedMain(source)
         frm.tv_data.SelectedNode = FindNode(frm.tv_data, "goods")
         Using dlg As New dlg_out()
@@ -50,19 +50,16 @@ Public Class AccessTests
             Handler(dlg, "连接_Click")
             dlg.tv_data.SelectedNode = FindNode(dlg.tv_data, "products")
             Handler(dlg, "Button3_Click")
-            Dim map As New Dictionary(Of String, String) From {{"id", "pid"}, {"title", "name"}, {"price", "cost"}, {"note", "memo"}}
+            Dim map As New Dictionary(Of String, String) From {{"id", "pid"}, {"title", "name"}, {"price", "cost"}, {"note", "memo"}, {"made", "made"}}
             For Each r As DataRow In data_all.dt_out.Rows
-                If map.ContainsKey(r("field1")) Then r("field2") = map(r("field1")) Else r("select") = False
+                r("field2") = map(r("field1"))
             Next
-            Dim fixedRow As DataRow = data_all.dt_out.Select("field1 = 'made'")(0)
-            fixedRow("select") = True
-            fixedRow("field2") = "remark"
-            fixedRow("fieldValue") = "imported"
+            data_all.dt_out.Select("field1 = 'note'")(0)("fieldValue") = "imported"
             Dim boxes As List(Of String) = ClosingMessageBoxes(Sub() Handler(dlg, "Button1_Click"))
             Assert.Equal(New String() {"提示"}, boxes.ToArray())
         End Using
-        Assert.Equal(New String() {"1|pen|1.5|imported|blue", "2|ink|7.25|imported|black", "3|pad|3|imported|it""s"},
-                     Rows(target, "select pid, name, cost, remark, memo from products order by pid").ToArray())
+        Assert.Equal(New String() {"1|pen|1.5|imported|03/04/2012 00:00:00", "2|ink|7.25|imported|05/06/2012 00:00:00", "3|pad|3|imported|07/08/2012 00:00:00"},
+                     Rows(target, "select pid, name, cost, memo, made from products order by pid").ToArray())
     End Sub
 
 End Class

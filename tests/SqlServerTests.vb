@@ -46,7 +46,7 @@ Public Class SqlServerTests
     <Fact>
     Public Sub ExportFromAccessIntoSqlServerInsertsEveryRow()
         Dim source As String = AccessTests.SourceFile()
-        NewDatabase(IO.Path.Combine(SqlServerFolder, "site.db"), "create table products (pid integer primary key, name nvarchar(20), cost float, remark ntext)")
+        NewDatabase(IO.Path.Combine(SqlServerFolder, "site.db"), "create table products (pid integer primary key, name nvarchar(20), cost float, remark ntext, made datetime)")
         Dim frm As main = StartedMain()
         frm.access.Checked = True
         PickFile(frm.database, source)
@@ -60,8 +60,8 @@ Public Class SqlServerTests
             dlg.database.SelectedValue = "site"
             Handler(dlg, "连接_Click")
             dlg.tv_data.SelectedNode = FindNode(dlg.tv_data, "products")
-            Assert.Equal(New Object() {"pid", "name", "cost", "remark"}, dlg.column_new_field.Items.Cast(Of Object)().ToArray())
-            Dim map As New Dictionary(Of String, String) From {{"id", "pid"}, {"title", "name"}, {"price", "cost"}}
+            Assert.Equal(New Object() {"pid", "name", "cost", "remark", "made"}, dlg.column_new_field.Items.Cast(Of Object)().ToArray())
+            Dim map As New Dictionary(Of String, String) From {{"id", "pid"}, {"title", "name"}, {"price", "cost"}, {"made", "made"}}
             For Each r As DataRow In data_all.dt_out.Rows
                 If map.ContainsKey(r("field1")) Then r("field2") = map(r("field1")) Else r("select") = False
             Next
@@ -71,8 +71,8 @@ Public Class SqlServerTests
             fixedRow("fieldValue") = "from access"
             ClosingMessageBoxes(Sub() Handler(dlg, "Button1_Click"))
         End Using
-        Assert.Equal(New String() {"1|pen|1.5|from access", "2|ink|7.25|from access", "3|pad|3|from access"},
-                     Rows(IO.Path.Combine(SqlServerFolder, "site.db"), "select pid, name, cost, remark from products order by pid").ToArray())
+        Assert.Equal(New String() {"1|pen|1.5|from access|03/04/2012 00:00:00", "2|ink|7.25|from access|05/06/2012 00:00:00", "3|pad|3|from access|07/08/2012 00:00:00"},
+                     Rows(IO.Path.Combine(SqlServerFolder, "site.db"), "select pid, name, cost, remark, made from products order by pid").ToArray())
     End Sub
 
     <Fact>
