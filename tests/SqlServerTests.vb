@@ -89,4 +89,29 @@ Public Class SqlServerTests
         Assert.Equal(3, t.Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub ExecuteSqlHelpersRunTheStatementOnTheChosenDatabase()
+        ShopDatabase()
+        data_all._data_type = "sql2005"
+        data_all._data_ip = SqlServerAddress()
+        data_all._data_base = "shop"
+        data_all._data_username = "sa"
+        data_all._data_password = ""
+        Assert.True(data_all.ExecuteSql("insert into clients values (11, 'Wang')"))
+        Assert.Equal(New Object() {"Wang"}, data_all.GetDataTable("select name from clients").Rows.Cast(Of DataRow)().Select(Function(r) r(0)).ToArray())
+        data_all._data_type = "Oracle"
+        Assert.False(data_all.ExecuteSql("insert into clients values (12, 'Zhao')"))
+        Dim sql05 As New clsMssql2005()
+        sql05.ip = SqlServerAddress()
+        sql05.database = "shop"
+        sql05.username = "sa"
+        sql05.password = ""
+        Assert.True(sql05.ExecuteSql("delete from clients where code = 11"))
+        Assert.Equal(0, sql05.GetDataTable("select * from clients").Rows.Count)
+        data_all._data_type = "access"
+        data_all._data_base = AccessTests.SourceFile()
+        Assert.True(data_all.ExecuteSql("update goods set note = 'red' where id = 1"))
+        Assert.Equal("red", data_all.GetDataTable("select note from goods where id = 1").Rows(0)(0))
+    End Sub
+
 End Class
