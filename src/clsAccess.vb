@@ -17,6 +17,7 @@ Public Class clsAccess
             conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & database
             Dim ad As New OleDbDataAdapter(sql, conn)
             ad.Fill(ds1, tableName)
+            dt = ds1.Tables(tableName)
             conn.Close()
             Return dt
         Catch ex As Exception
@@ -27,17 +28,22 @@ Public Class clsAccess
 
     ''' <summary>
     ''' Clears ds_tmp, then adds the "Tables" list followed by one column table per entry.
-    ''' Tables.Add rejects a repeated name, so every name must be unique.
+    ''' Tables.Add rejects a repeated name, so every name must be unique. A file that cannot be
+    ''' read as a database is reported in a message box, and no "Tables" is added.
     ''' </summary>
     Public Sub getAllTablesFields(ByVal ds_tmp As DataSet)
         ds_tmp.Reset()
-        Dim dt As DataTable = ImportHelpers.getAccessInfo(database, "Tables", "table")
-        ds_tmp.Tables.Add(dt)
-        Dim dt_table As DataTable
-        For i As Integer = 0 To dt.Rows.Count - 1
-            dt_table = ImportHelpers.getAccessInfo(database, CStr(dt.Rows(i)(0)), "field")
-            ds_tmp.Tables.Add(dt_table)
-        Next
+        Try
+            Dim dt As DataTable = ImportHelpers.getAccessInfo(database, "Tables", "table")
+            ds_tmp.Tables.Add(dt)
+            Dim dt_table As DataTable
+            For i As Integer = 0 To dt.Rows.Count - 1
+                dt_table = ImportHelpers.getAccessInfo(database, CStr(dt.Rows(i)(0)), "field")
+                ds_tmp.Tables.Add(dt_table)
+            Next
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 
     Public Sub getAllViewsFields(ByVal ds_tmp As DataSet)
@@ -59,6 +65,7 @@ Public Class clsAccess
     Public Sub createDataset(ByVal ds_tmp As DataSet)
         Dim dcol As New DataColumn
         getAllTablesFields(ds_tmp)
+        If ds_tmp.Tables("Tables") Is Nothing Then Exit Sub
 
         ImportHelpers.InitSet(ds_tmp, "access", ip, port, username, password, database, mulLanguage, codetype) '设置默认列数据库类型、字符集及是否多语言
         ds_tmp.Tables("Tables").Columns(0).ColumnName = "name"

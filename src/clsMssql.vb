@@ -29,6 +29,8 @@ Public Class clsMssql
         ds_tmp.Reset()
         Dim sql As String = "select name from sysobjects where type='U'and status>1"
         Dim dt As DataTable = Query(ds_tmp, sql, database, "Tables")
+        ' Query has shown the error and returns Nothing when it fails; the read stops there.
+        If dt Is Nothing Then Exit Sub
 
         Dim dt_table As DataTable
 
@@ -50,6 +52,7 @@ Public Class clsMssql
         ' Fill appends to the existing "Tables", so view names follow the table names and the loop
         ' below walks both. Table names match nothing under d.xtype='V', so they add no rows.
         dt = Query(ds_tmp, sql, database, "Tables")
+        If dt Is Nothing Then Exit Sub
 
         For i As Integer = 0 To dt.Rows.Count - 1
             sql = "SELECT a.name N'Field',(case when (SELECT count(*) FROM sysobjects WHERE (name in (SELECT name FROM sysindexes WHERE (id = a.id) AND " + _
@@ -65,6 +68,7 @@ Public Class clsMssql
         ds_tmp.Reset()
         Dim dcol As New DataColumn
         getAllTablesFields(ds_tmp)
+        If ds_tmp.Tables("Tables") Is Nothing Then Exit Sub
 
         '设置默认列数据库类型、字符集及是否多语言
         ImportHelpers.InitSet(ds_tmp, "mssql", ip, port, username, password, database, mulLanguage, codetype)

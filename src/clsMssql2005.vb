@@ -52,6 +52,7 @@ Public Class clsMssql2005
             SqlCon.Close()
             Return True
         Catch ex As Exception
+            SqlCon.Close()
             data_all.WriteErr(ex, sql)
             Return False
         End Try
@@ -109,6 +110,8 @@ Public Class clsMssql2005
             _szSql = ""
             _szSql = "select name from sysobjects where type='U'"
             _dt = Query(ds_tmp, _szSql, database, "Tables")
+            ' Query has shown the error and returns Nothing when it fails; the read stops there.
+            If _dt Is Nothing Then Exit Sub
             For _i = 0 To _dt.Rows.Count - 1
                 _szSql = ""
                 ' The aliases Field, Type, Len, Key and caption, and 'PRI' in Key, match what
@@ -167,6 +170,7 @@ Public Class clsMssql2005
             ' loop below therefore also visits every user table; for those the XTYPE 'V' join
             ' finds no rows, and their tables stay as read above.
             _dt = Query(ds_tmp, _szSql, database, "Tables")
+            If _dt Is Nothing Then Exit Sub
             For _i = 0 To _dt.Rows.Count - 1
                 _szSql = ""
                 _szSql += "SELECT   "
@@ -214,8 +218,7 @@ Public Class clsMssql2005
             Next
 
         Catch ex As Exception
-            ' Any failure, including Nothing from Query, ends the read here and keeps the tables
-            ' read so far.
+            ' Any other failure ends the read here and keeps the tables read so far.
             MessageBox.Show(ex.Message, "提示", MessageBoxButtons.OK)
         End Try
 
@@ -230,6 +233,8 @@ Public Class clsMssql2005
         Dim _szName As String
         Dim CodeCol As DataColumn = New DataColumn()
         getAllTablesFields(ds_tmp)
+        ' A failed read of the table list leaves no "Tables" to build on.
+        If ds_tmp.Tables("Tables") Is Nothing Then Exit Sub
         ImportHelpers.InitSet(ds_tmp, "mssql", ip, port, username, password, database, mulLanguage, codetype)
         ' The sysobjects query already names this column "name"; the MySQL version needs the
         ' rename.

@@ -20,7 +20,7 @@ Public Class clsMysql
     Public Function Query(ByVal ds1 As DataSet, ByVal sql As String, ByVal database As String, ByVal tableName As String) As DataTable
 
         Try
-            Dim ssxxgl As MySqlConnection = New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & ip & ";user id=" & username & ";Password=" & password)
+            Dim ssxxgl As MySqlConnection = New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & ip & ";port=" & port & ";user id=" & username & ";Password=" & password)
             Dim da As New MySqlDataAdapter(sql, ssxxgl)
             da.Fill(ds1, tableName)
             ' This writes the public dt field, not a local, so dt keeps the last table filled
@@ -40,7 +40,7 @@ Public Class clsMysql
 
         Try
             Dim dt As New DataTable
-            Dim ssxxgl As New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & ip & ";user id=" & username & ";Password=" & password)
+            Dim ssxxgl As New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & ip & ";port=" & port & ";user id=" & username & ";Password=" & password)
             Dim da As New MySqlDataAdapter(sql, ssxxgl)
             da.Fill(dt)
             ssxxgl.Close()
@@ -98,6 +98,7 @@ Public Class clsMysql
 
         Dim dr As DataRow
         Dim _i As Integer
+        If dt1 Is Nothing Then Return tempDt
         For _i = 0 To dt1.Rows.Count - 1
             dr = tempDt.NewRow
             ' Comment is returned only by the FULL form of SHOW FIELDS.
@@ -115,7 +116,8 @@ Public Class clsMysql
     End Function
 
     ''' <summary>
-    ''' There is no Try here. If Query returns Nothing, reading _dt.Rows throws to the caller.
+    ''' There is no Try here. If Query fails it has shown the error and returns Nothing, and the
+    ''' read stops with no "Tables" in ds_tmp.
     ''' </summary>
     Public Sub getAllTablesFields(ByVal ds_tmp As DataSet)
         ds_tmp.Reset()
@@ -125,6 +127,7 @@ Public Class clsMysql
         '读表名
         _szSql = "SHOW tables FROM `" & Replace(database, "`", "``") & "`"
         _dt = Query(ds_tmp, _szSql, database, "Tables")
+        If _dt Is Nothing Then Exit Sub
         For _i = 0 To _dt.Rows.Count - 1
             _szSql = "show full fields from `" & Replace(CStr(_dt.Rows(_i)(0)), "`", "``") & "`"
             _dt1 = getFields(_szSql)
@@ -137,6 +140,7 @@ Public Class clsMysql
         Dim _szName As String
         Dim CodeCol As DataColumn = New DataColumn()
         getAllTablesFields(ds_tmp)
+        If ds_tmp.Tables("Tables") Is Nothing Then Exit Sub
         ImportHelpers.InitSet(ds_tmp, "mysql", ip, port, username, password, database, mulLanguage, codetype)
         ' SHOW TABLES names its column Tables_in_ followed by the database name; renaming it gives
         ' shared code "name".

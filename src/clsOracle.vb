@@ -69,6 +69,8 @@ Public Class clsOracle
         '获取所有表
         sql = "select TABLE_NAME from all_tables where TABLESPACE_NAME='USERS'"
         Dim dt As System.Data.DataTable = Query(ds_tmp, sql, database, "Tables")
+        ' Query has shown the error and returns Nothing when it fails; the read stops there.
+        If dt Is Nothing Then Exit Sub
         Dim i As Integer
         For i = 0 To dt.Rows.Count - 1
 
@@ -84,12 +86,13 @@ Public Class clsOracle
             sql = "select col.column_name from user_constraints con,  user_cons_columns col where con.constraint_name = col.constraint_name and con.constraint_type='P' and col.table_name = '" & dt.Rows(i)("TABLE_NAME").ToString().Replace("'", "''") & "'"
             Dim dt_key As DataTable = GetDataTable(sql)
             If dt_key.Rows.Count > 0 Then
-                ' Only the first row of dt_key is compared, so with a multi-column key one column
-                ' gets PRI and the rest get "". Column lookups such as "column_name" and "field"
-                ' ignore case in a DataTable.
+                ' Every row of dt_key is compared, so each column of a multi-column key gets PRI
+                ' and the others get "". Column lookups such as "column_name" and "field" ignore
+                ' case in a DataTable.
                 For m = 0 To ds_tmp.Tables(dt.Rows(i)("TABLE_NAME")).Rows.Count - 1
 
-                    If dt_key.Rows(0)("column_name") = ds_tmp.Tables(dt.Rows(i)("TABLE_NAME")).Rows(m)("field") Then
+                    Dim field As Object = ds_tmp.Tables(dt.Rows(i)("TABLE_NAME")).Rows(m)("field")
+                    If dt_key.Rows.Cast(Of DataRow)().Any(Function(k) k("column_name") = field) Then
                         ds_tmp.Tables(dt.Rows(i)("TABLE_NAME")).Rows(m)("Key") = "PRI"
                     Else
                         ds_tmp.Tables(dt.Rows(i)("TABLE_NAME")).Rows(m)("Key") = ""
@@ -110,6 +113,7 @@ Public Class clsOracle
         ' This must run before the steps below, because it resets ds_tmp and creates the "Tables"
         ' table that is renamed and extended next.
         getAllTablesFields(ds_tmp)
+        If ds_tmp.Tables("Tables") Is Nothing Then Exit Sub
 
         ImportHelpers.InitSet(ds_tmp, "oracle", ip, port, username, password, database, mulLanguage, codetype)
 

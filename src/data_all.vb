@@ -40,30 +40,28 @@ Module data_all
 
     Public Function GetDataTable(ByVal ds As DataSet, ByVal table As String, ByVal sql As String, ByVal start As Integer, ByVal size As Integer) As DataTable
         ' Fill skips the first start rows (counting from zero) and keeps at most size rows, adding
-        ' them to ds.Tables(table). For example, start 20 and size 10 adds records 21 to 30. The
-        ' returned dt stays empty, so read the rows from ds.Tables(table). An unmatched _data_type
-        ' or an error returns Nothing.
+        ' them to ds.Tables(table), which is returned. For example, start 20 and size 10 adds
+        ' records 21 to 30. An unmatched _data_type or an error returns Nothing.
         Try
-            Dim dt As New DataTable
             If _data_type = "mysql" Then
-                Dim mysql_conn As New MySqlConnection("Persist Security Info=False;database=" & _data_base & ";server=" & _data_ip & ";user id=" & _data_username & ";Password=" & _data_password)
+                Dim mysql_conn As New MySqlConnection("Persist Security Info=False;database=" & _data_base & ";server=" & _data_ip & ";port=" & _data_port & ";user id=" & _data_username & ";Password=" & _data_password)
                 Dim myMysql As New MySqlDataAdapter(sql, mysql_conn)
                 myMysql.Fill(ds, start, size, table)
                 mysql_conn.Close()
-                Return dt
+                Return ds.Tables(table)
             ElseIf _data_type = "mssql" Then
                 ' "mssql" and "sql2005" build the same SqlClient connection string.
                 Dim mssql_conn As New SqlConnection("Data Source=" & _data_ip & ";database=" & _data_base & ";user id=" & _data_username & ";pwd=" & _data_password)
                 Dim myMssql As New SqlDataAdapter(sql, mssql_conn)
                 myMssql.Fill(ds, start, size, table)
                 mssql_conn.Close()
-                Return dt
+                Return ds.Tables(table)
             ElseIf _data_type = "sql2005" Then
                 Dim sql2005_conn As New SqlConnection("Data Source=" & _data_ip & ";database=" & _data_base & ";user id=" & _data_username & ";pwd=" & _data_password)
                 Dim mySql2005 As New SqlDataAdapter(sql, sql2005_conn)
                 mySql2005.Fill(ds, start, size, table)
                 sql2005_conn.Close()
-                Return dt
+                Return ds.Tables(table)
             ElseIf _data_type = "access" Then
                 Dim myaccess_conn As New OleDbConnection
                 ' For Access, _data_base is the database file path, and the ip, user and password
@@ -73,7 +71,7 @@ Module data_all
                 Dim myaccess As New OleDbDataAdapter(sql, myaccess_conn)
                 myaccess.Fill(ds, start, size, table)
                 myaccess_conn.Close()
-                Return dt
+                Return ds.Tables(table)
             ElseIf _data_type = "Oracle" Then
                 ' Oracle takes _data_base as the Data Source name; _data_ip and _data_port are not
                 ' used.
@@ -84,7 +82,7 @@ Module data_all
                 oracle.Fill(ds, start, size, table)
 
                 conn.Close()
-                Return dt
+                Return ds.Tables(table)
             End If
         Catch ex As Exception
             MessageBox.Show(ex.StackTrace & vbCrLf & ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -98,7 +96,7 @@ Module data_all
         Try
             Dim dt As New DataTable
             If _data_type = "mysql" Then
-                Dim mysql_conn As New MySqlConnection("Persist Security Info=False;database=" & _data_base & ";server=" & _data_ip & ";user id=" & _data_username & ";Password=" & _data_password)
+                Dim mysql_conn As New MySqlConnection("Persist Security Info=False;database=" & _data_base & ";server=" & _data_ip & ";port=" & _data_port & ";user id=" & _data_username & ";Password=" & _data_password)
                 Dim myMysql As New MySqlDataAdapter(sql, mysql_conn)
                 myMysql.Fill(dt)
                 mysql_conn.Close()
@@ -200,11 +198,12 @@ Module data_all
                 myaccess_conn.Close()
                 Return True
             Catch ex As Exception
+                myaccess_conn.Close()
                 WriteErr(ex, sql)
                 Return False
             End Try
         ElseIf _data_type = "mysql" Then
-            Dim mysql_conn As New MySqlConnection("Persist Security Info=False;database=" & _data_base & ";server=" & _data_ip & ";user id=" & _data_username & ";Password=" & _data_password)
+            Dim mysql_conn As New MySqlConnection("Persist Security Info=False;database=" & _data_base & ";server=" & _data_ip & ";port=" & _data_port & ";user id=" & _data_username & ";Password=" & _data_password)
             Dim mysql As New MySqlCommand(sql, mysql_conn)
             Try
                 If mysql_conn.State = ConnectionState.Open Then
@@ -215,6 +214,7 @@ Module data_all
                 mysql_conn.Close()
                 Return True
             Catch ex As Exception
+                mysql_conn.Close()
                 WriteErr(ex, sql)
                 Return False
             End Try
@@ -230,6 +230,7 @@ Module data_all
                 mssql_conn.Close()
                 Return True
             Catch ex As Exception
+                mssql_conn.Close()
                 WriteErr(ex, sql)
                 Return False
             End Try
@@ -245,6 +246,7 @@ Module data_all
                 sql2005_conn.Close()
                 Return True
             Catch ex As Exception
+                sql2005_conn.Close()
                 WriteErr(ex, sql)
                 Return False
             End Try

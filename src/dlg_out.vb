@@ -94,7 +94,7 @@ Public Class dlg_out
             ' connect button has stored them.
             If mysql.Checked = True Then
 
-                connectionString = "Persist Security Info=False;database=" & database & ";server=" & ip.Text.Trim & ";user id=" & username.Text.Trim & ";Password=" & password.Text.Trim
+                connectionString = "Persist Security Info=False;database=" & database & ";server=" & ip.Text.Trim & ";port=" & port.Text.Trim & ";user id=" & username.Text.Trim & ";Password=" & password.Text.Trim
                 Dim myConn1 As New MySql.Data.MySqlClient.MySqlConnection(connectionString)
                 DataAdapter3 = New MySqlDataAdapter(sql, myConn1)
                 DataAdapter3.Fill(result)
@@ -136,7 +136,7 @@ Public Class dlg_out
             Dim connectionString As String
             If mysql.Checked = True Then
 
-                connectionString = "Persist Security Info=False;database=" & database & ";server=" & ip.Text.Trim & ";user id=" & username.Text.Trim & ";Password=" & password.Text.Trim
+                connectionString = "Persist Security Info=False;database=" & database & ";server=" & ip.Text.Trim & ";port=" & port.Text.Trim & ";user id=" & username.Text.Trim & ";Password=" & password.Text.Trim
                 Dim myConn1 As New MySql.Data.MySqlClient.MySqlConnection(connectionString)
                 DataAdapter3 = New MySqlDataAdapter(sql, myConn1)
                 ' Fills into ds1 under tableName and returns that table from the set. Filling an
@@ -183,7 +183,7 @@ Public Class dlg_out
             ' SqlClient.
             If data_all._data_type = "mysql" Then
 
-                connectionString = "Persist Security Info=False;database=" & data_all._data_base & ";server=" & data_all._data_ip & ";user id=" & data_all._data_username & ";Password=" & data_all._data_password
+                connectionString = "Persist Security Info=False;database=" & data_all._data_base & ";server=" & data_all._data_ip & ";port=" & data_all._data_port & ";user id=" & data_all._data_username & ";Password=" & data_all._data_password
                 Dim myConn1 As New MySql.Data.MySqlClient.MySqlConnection(connectionString)
                 DataAdapter3 = New MySqlDataAdapter(sql, myConn1)
                 DataAdapter3.Fill(result)
@@ -379,12 +379,13 @@ Public Class dlg_out
         Try
 
             ' For each source row, the column list and values are rebuilt from the selected
-            ' mapping rows in one pass. Column i of fields therefore always pairs with values(i).
+            ' mapping rows that name a target field, in one pass. Column i of fields therefore
+            ' always pairs with values(i).
             For i As Integer = 0 To dtdata.Rows.Count - 1
                 Dim field1 As String = ""
                 Dim values As New List(Of Object)
                 For j As Integer = 0 To dt_out.Rows.Count - 1
-                    If dt_out.Rows(j).Item("select") = True Then
+                    If dt_out.Rows(j).Item("select") = True And dt_out.Rows(j).Item("field2").ToString <> "" Then
                         field1 = field1 & dt_out.Rows(j).Item("field2") & ","
 
                         ' A non-empty "fieldValue" replaces the source cell, so every exported row
@@ -398,6 +399,8 @@ Public Class dlg_out
                             Else
                                 values.Add(dt_out.Rows(j).Item("fieldValue"))
                             End If
+                        ElseIf IsDBNull(dtdata.Rows(i).Item(dt_out.Rows(j).Item("field1"))) Then
+                            values.Add(Nothing)
                         Else
                             If dt_out.Rows(j).Item("field1_type").ToString.ToLower Like "*char*" Or dt_out.Rows(j).Item("field1_type").ToString.ToLower Like "*text*" Or dt_out.Rows(j).Item("field1_type").ToString.ToLower Like "*date*" Then
                                 values.Add(CStr(filterHtml(dtdata.Rows(i).Item(dt_out.Rows(j).Item("field1")))))
@@ -418,7 +421,8 @@ Public Class dlg_out
             Next
             MessageBox.Show("导出完成！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
-
+            ' The rows before the failing one stay exported.
+            MessageBox.Show(ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -430,7 +434,7 @@ Public Class dlg_out
     Private Sub ExecuteInsert(ByVal fields As String, ByVal values As List(Of Object))
         Dim connection As IDbConnection
         If data_all._data_type = "mysql" Then
-            connection = New MySqlConnection("Persist Security Info=False;database=" & data_all._data_base & ";server=" & data_all._data_ip & ";user id=" & data_all._data_username & ";Password=" & data_all._data_password)
+            connection = New MySqlConnection("Persist Security Info=False;database=" & data_all._data_base & ";server=" & data_all._data_ip & ";port=" & data_all._data_port & ";user id=" & data_all._data_username & ";Password=" & data_all._data_password)
         ElseIf data_all._data_type = "access" Then
             connection = New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & data_all._data_base)
         Else

@@ -209,7 +209,7 @@ Public Class main
         Try
             Dim dt As New DataTable
             If Me.mysql.Checked = True Then
-                Dim mycon As New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & Me.ip.Text.Trim & ";user id=" & Me.username.Text.Trim & ";Password=" & Me.password.Text.Trim)
+                Dim mycon As New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & Me.ip.Text.Trim & ";port=" & Me.port.Text.Trim & ";user id=" & Me.username.Text.Trim & ";Password=" & Me.password.Text.Trim)
                 Dim myada As New MySqlDataAdapter(sql, mycon)
                 myada.Fill(dt)
                 mycon.Close()
@@ -244,7 +244,7 @@ Public Class main
         Try
             Dim dt As New DataTable
             If Me.mysql.Checked = True Then
-                Dim mycon As New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & Me.ip.Text.Trim & ";user id=" & Me.username.Text.Trim & ";Password=" & Me.password.Text.Trim)
+                Dim mycon As New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & Me.ip.Text.Trim & ";port=" & Me.port.Text.Trim & ";user id=" & Me.username.Text.Trim & ";Password=" & Me.password.Text.Trim)
                 Dim myada As New MySqlDataAdapter(sql, mycon)
                 myada.Fill(ds1, tableName)
                 dt = ds1.Tables(tableName)
@@ -346,7 +346,7 @@ Public Class main
         Try
             Dim dt As New DataTable
             If Me._data_type = "mysql" Then
-                Dim mycon As New MySqlConnection("Persist Security Info=False;database=" & _data_base & ";server=" & Me._data_ip & ";user id=" & Me._data_username & ";Password=" & Me._data_password)
+                Dim mycon As New MySqlConnection("Persist Security Info=False;database=" & _data_base & ";server=" & Me._data_ip & ";port=" & Me._data_port & ";user id=" & Me._data_username & ";Password=" & Me._data_password)
                 Dim myada As New MySqlDataAdapter(sql, mycon)
                 myada.Fill(dt)
                 mycon.Close()
@@ -404,6 +404,9 @@ Public Class main
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim sql As String
+        If tv_data.SelectedNode Is Nothing Then
+            Exit Sub
+        End If
         ImportHelpers.nowTable = tv_data.SelectedNode.Text.Trim
 
         If _data_view = True Then
@@ -454,7 +457,7 @@ Public Class main
             xdm.Load(Application.StartupPath & "\copyright.xml")
 
             Dim cy As XmlNode = xdm.SelectSingleNode("/UPDATE/copyright")
-            If power.Copyright.Trim < cy.InnerText.Trim Then
+            If Val(power.Copyright.Trim) < Val(cy.InnerText.Trim) Then
                 If MessageBox.Show("发现最新版本了，是否要升级?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                     Shell(Application.StartupPath & "\update.exe", AppWinStyle.NormalFocus)
                     Application.Exit()

@@ -39,7 +39,8 @@ Public Module power
         Dim myrq As HttpWebRequest = HttpWebRequest.Create(URL)
         Dim myrp As HttpWebResponse = myrq.GetResponse
         Dim totalBytes As Long = myrp.ContentLength
-        Prog.Maximum = totalBytes
+        ' A response without a length (chunked) gives -1: the bar then stays as it is.
+        If totalBytes >= 0 Then Prog.Maximum = totalBytes
         Dim st As Stream = myrp.GetResponseStream
         Dim so As Stream = New FileStream(Filename, FileMode.Create)
         Dim totalDownloadedByte As Long = 0
@@ -49,7 +50,7 @@ Public Module power
             totalDownloadedByte = osize + totalDownloadedByte
             Application.DoEvents()
             so.Write(by, 0, osize)
-            Prog.Value = totalDownloadedByte
+            If totalBytes >= 0 Then Prog.Value = totalDownloadedByte
             osize = st.Read(by, 0, CInt(by.Length))
         End While
         so.Close()

@@ -75,7 +75,7 @@ Public Class systemupdate
             ProgressBar1.Value = 0
             doc.Load(strPathConfig)
             m_node = doc.SelectSingleNode("/UPDATE/copyright")
-            If Copyright.Trim < m_node.InnerText.Trim Then
+            If Val(Copyright.Trim) < Val(m_node.InnerText.Trim) Then
 
                 m_nodelist = doc.SelectNodes("/UPDATE/filelist/file")
                 ProgressBar1.Minimum = 0
@@ -98,7 +98,7 @@ Public Class systemupdate
                 Me.Close()
             End If
         Catch
-            MsgBox(Err.ToString)
+            MsgBox(Err.Description)
         End Try
 
     End Sub

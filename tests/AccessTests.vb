@@ -18,6 +18,18 @@ Public Class AccessTests
         Return frm
     End Function
 
+    ' The export dialog, connected to an Access target file, with the target table picked in its
+    ' tree.
+    Private Shared Function ExportDialog(ByVal target As String, ByVal table As String) As dlg_out
+        Dim dlg As New dlg_out()
+        dlg.Show()
+        dlg.access.Checked = True
+        PickFile(dlg.database, target)
+        Handler(dlg, "连接_Click")
+        dlg.tv_data.SelectedNode = FindNode(dlg.tv_data, table)
+        Return dlg
+    End Function
+
     <Fact>
     Public Sub ConnectShowsEveryTableWithItsFields()
         Dim frm As main = ConnectedMain(SourceFile())
@@ -26,6 +38,9 @@ Public Class AccessTests
 
     <Fact>
     Public Sub ClickingATableShowsItsRowsAndAConditionFiltersThem()
+        ' 查询 before any table is chosen does nothing.
+        StartedMain().tv_data.Nodes.Clear()
+        Handler(StartedMain(), "Button2_Click")
         Dim frm As main = ConnectedMain(SourceFile())
         frm.tv_data.SelectedNode = FindNode(frm.tv_data, "goods")
         Assert.Equal("goods", ImportHelpers.nowTable)
@@ -43,12 +58,7 @@ Public Class AccessTests
             "create table products (pid integer primary key, name text, cost real, memo text, made datetime)")
         Dim frm As main = ConnectedMain(source)
         frm.tv_data.SelectedNode = FindNode(frm.tv_data, "goods")
-        Using dlg As New dlg_out()
-            dlg.Show()
-            dlg.access.Checked = True
-            PickFile(dlg.database, target)
-            Handler(dlg, "连接_Click")
-            dlg.tv_data.SelectedNode = FindNode(dlg.tv_data, "products")
+        Using dlg As dlg_out = ExportDialog(target, "products")
             Handler(dlg, "Button3_Click")
             Dim map As New Dictionary(Of String, String) From {{"id", "pid"}, {"title", "name"}, {"price", "cost"}, {"note", "memo"}, {"made", "made"}}
             For Each r As DataRow In data_all.dt_out.Rows
@@ -60,6 +70,28 @@ Public Class AccessTests
         End Using
         Assert.Equal(New String() {"1|pen|1.5|imported|03/04/2012 00:00:00", "2|ink|7.25|imported|05/06/2012 00:00:00", "3|pad|3|imported|07/08/2012 00:00:00"},
                      Rows(target, "select pid, name, cost, memo, made from products order by pid").ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ExportLeavesOutUnmappedFieldsWritesNullsAndReportsAFailedInsert()
+        Dim source As String = NewDatabase(IO.Path.Combine(Folder("access_nulls"), "notes.mdb"),
+            "create table notes (id integer primary key, title char(20), body text)",
+            "insert into notes values (1, 'a', null)",
+            "insert into notes values (2, 'b', 'x')")
+        Dim target As String = NewDatabase(IO.Path.Combine(Folder("access_nulls_target"), "site.mdb"),
+            "create table posts (pid integer primary key, content text)")
+        Dim frm As main = ConnectedMain(source)
+        frm.tv_data.SelectedNode = FindNode(frm.tv_data, "notes")
+        Using dlg As dlg_out = ExportDialog(target, "posts")
+            ' title stays selected, as every field starts, with no target field
+            data_all.dt_out.Select("field1 = 'id'")(0)("field2") = "pid"
+            data_all.dt_out.Select("field1 = 'body'")(0)("field2") = "content"
+            Assert.Equal(New String() {"提示"}, ClosingMessageBoxes(Sub() Handler(dlg, "Button1_Click")).ToArray())
+            Assert.Equal(New String() {"1|NULL", "2|x"}, Rows(target, "select pid, content from posts order by pid").ToArray())
+            data_all.dt_out.Select("field1 = 'title'")(0)("field2") = "heading"
+            Assert.Equal(New String() {"提示"}, ClosingMessageBoxes(Sub() Handler(dlg, "Button1_Click")).ToArray())
+        End Using
+        Assert.Equal(2, Rows(target, "select * from posts").Count)
     End Sub
 
 End Class

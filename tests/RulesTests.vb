@@ -92,4 +92,39 @@ Public Class RulesTests
         Assert.Equal("", data_all.filterHtml(""))
     End Sub
 
+    ' Each back end's createDataset on a database it cannot read shows the error and leaves no
+    ' "Tables" to build a tree on.
+    <Fact>
+    Public Sub CreateDatasetOfADatabaseThatCannotBeReadShowsTheErrorAndLeavesNoTables()
+        Dim accessDb As New clsAccess()
+        accessDb.database = IO.Path.Combine(Folder("not_database"), "notes.mdb")
+        IO.File.WriteAllText(accessDb.database, "not a database")
+        Dim sql2005Db As New clsMssql2005()
+        Dim mssqlDb As New clsMssql()
+        For Each server As Object In {sql2005Db, mssqlDb}
+            server.ip = SqlServerAddress()
+            server.database = "missing"
+            server.username = "sa"
+        Next
+        ' The MySQL server is looked for at the given port.
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim accepted As Threading.Tasks.Task(Of Net.Sockets.TcpClient) = listener.AcceptTcpClientAsync()
+        accepted.ContinueWith(Sub(t) t.Result.Close())
+        Dim mysqlDb As New clsMysql()
+        mysqlDb.ip = "127.0.0.1"
+        mysqlDb.port = CStr(CType(listener.LocalEndpoint, Net.IPEndPoint).Port)
+        mysqlDb.database = "shop"
+        Try
+            For Each back As Object In {accessDb, sql2005Db, mssqlDb, mysqlDb, New clsOracle()}
+                Dim ds As New DataSet()
+                Assert.Single(ClosingMessageBoxes(Sub() back.createDataset(ds)))
+                Assert.Null(ds.Tables("Tables"))
+            Next
+            Assert.Equal(Threading.Tasks.TaskStatus.RanToCompletion, accepted.Status)
+        Finally
+            listener.Stop()
+        End Try
+    End Sub
+
 End Class

@@ -112,6 +112,8 @@ Public Class SqlServerTests
         data_all._data_base = AccessTests.SourceFile()
         Assert.True(data_all.ExecuteSql("update goods set note = 'red' where id = 1"))
         Assert.Equal("red", data_all.GetDataTable("select note from goods where id = 1").Rows(0)(0))
+        Assert.Equal(New Object() {2L}, data_all.GetDataTable(New DataSet(), "goods", "select id from goods order by id", 1, 1).Rows.Cast(Of DataRow)().Select(Function(r) r(0)).ToArray())
+        Assert.Equal(3, New clsAccess().Query(New DataSet(), "select * from goods", data_all._data_base, "goods").Rows.Count)
     End Sub
 
 End Class

@@ -6,15 +6,21 @@ Imports System.Threading
 ' registration codes.
 Public Class UpdateTests
 
-    ' Serves body once at http://127.0.0.1:<port>/ and returns that address.
-    Private Shared Function ServeOnce(ByVal body As Byte()) As String
+    ' Serves body once at http://127.0.0.1:<port>/, with its length or without (an HTTP/1.0 answer
+    ' that ends where the connection closes), and returns that address.
+    Private Shared Function ServeOnce(ByVal body As Byte(), Optional ByVal withoutLength As Boolean = False) As String
         Dim port As Integer = New Random().Next(20000, 40000)
         Dim listener As New HttpListener()
         listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
         listener.Start()
         ThreadPool.QueueUserWorkItem(Sub()
                                          Dim context As HttpListenerContext = listener.GetContext()
-                                         context.Response.ContentLength64 = body.Length
+                                         If withoutLength Then
+                                             context.Response.ProtocolVersion = HttpVersion.Version10
+                                             context.Response.KeepAlive = False
+                                         Else
+                                             context.Response.ContentLength64 = body.Length
+                                         End If
                                          context.Response.OutputStream.Write(body, 0, body.Length)
                                          context.Response.Close()
                                          listener.Stop()
@@ -32,6 +38,29 @@ Public Class UpdateTests
         power.DownFile(ServeOnce(body) & "copyright.xml", file, bar)
         Assert.Equal(body.Length, bar.Value)
         Assert.Equal(body.Length, bar.Maximum)
+        IO.File.Delete(file)
+        power.DownFile(ServeOnce(body, True) & "copyright.xml", file, New ProgressBar())
+        Assert.Equal(body, IO.File.ReadAllBytes(file))
+    End Sub
+
+    <Fact>
+    Public Sub AStartOffersTheUpdateWhenTheServersCopyrightIsAHigherNumber()
+        StartedMain()
+        Dim ini As String = IO.Path.Combine(Application.StartupPath, "set.ini")
+        Dim setIni As String = IO.File.ReadAllText(ini)
+        Dim outputTable As DataTable = data_all.dt_out
+        Try
+            IO.File.WriteAllText(ini, "[SYSTEM]" & vbLf & "copyright=9" & vbLf & "[UPDATE]" & vbLf & "url=" & ServeOnce(Text.Encoding.UTF8.GetBytes("<UPDATE><copyright>10</copyright></UPDATE>")) & vbLf)
+            ' main_Load defines the output table anew
+            data_all.dt_out = New DataTable()
+            Using frm As New main()
+                Assert.Equal(New String() {"提示"}, ClosingMessageBoxes(Sub() frm.Show()).ToArray())
+            End Using
+        Finally
+            IO.File.WriteAllText(ini, setIni)
+            data_all.dt_out = outputTable
+            power.GetPowerINI()
+        End Try
     End Sub
 
     <Fact>
