@@ -6,10 +6,13 @@ Imports System.Threading
 ' registration codes.
 Public Class UpdateTests
 
+    Private Shared ReadOnly ports As New Random()
+
     ' Serves body once at http://127.0.0.1:<port>/, with its length or without (an HTTP/1.0 answer
-    ' that ends where the connection closes), and returns that address.
+    ' that ends where the connection closes), and returns that address. The listener is left to
+    ' the end of the run: Mono's HttpListener stopped at once can garble the answer it just sent.
     Private Shared Function ServeOnce(ByVal body As Byte(), Optional ByVal withoutLength As Boolean = False) As String
-        Dim port As Integer = New Random().Next(20000, 40000)
+        Dim port As Integer = ports.Next(20000, 40000)
         Dim listener As New HttpListener()
         listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
         listener.Start()
@@ -23,7 +26,6 @@ Public Class UpdateTests
                                          End If
                                          context.Response.OutputStream.Write(body, 0, body.Length)
                                          context.Response.Close()
-                                         listener.Stop()
                                      End Sub)
         Return "http://127.0.0.1:" & port & "/"
     End Function
@@ -45,7 +47,6 @@ Public Class UpdateTests
 
     <Fact>
     Public Sub AStartOffersTheUpdateWhenTheServersCopyrightIsAHigherNumber()
-        StartedMain()
         Dim ini As String = IO.Path.Combine(Application.StartupPath, "set.ini")
         Dim setIni As String = IO.File.ReadAllText(ini)
         Dim outputTable As DataTable = data_all.dt_out
