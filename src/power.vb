@@ -45,13 +45,13 @@ Public Module power
         Dim so As Stream = New FileStream(Filename, FileMode.Create)
         Dim totalDownloadedByte As Long = 0
         Dim by As Byte() = New Byte(1024) {}
-        Dim osize As Integer = st.Read(by, 0, CInt(by.Length))
+        Dim osize As Integer = st.Read(by, 0, by.Length)
         While (osize > 0)
             totalDownloadedByte = osize + totalDownloadedByte
             Application.DoEvents()
             so.Write(by, 0, osize)
             If totalBytes >= 0 Then Prog.Value = totalDownloadedByte
-            osize = st.Read(by, 0, CInt(by.Length))
+            osize = st.Read(by, 0, by.Length)
         End While
         so.Close()
         st.Close()
@@ -66,12 +66,12 @@ Public Module power
         Dim so As Stream = New FileStream(Filename, FileMode.Create)
         Dim totalDownloadedByte As Long = 0
         Dim by As Byte() = New Byte(1024) {}
-        Dim osize As Integer = st.Read(by, 0, CInt(by.Length))
+        Dim osize As Integer = st.Read(by, 0, by.Length)
         While (osize > 0)
             totalDownloadedByte = osize + totalDownloadedByte
             Application.DoEvents()
             so.Write(by, 0, osize)
-            osize = st.Read(by, 0, CInt(by.Length))
+            osize = st.Read(by, 0, by.Length)
         End While
         so.Close()
         st.Close()

@@ -91,7 +91,7 @@ Public Class systemupdate
                 Copyright = m_node.InnerText.Trim
                 WriteINI("SYSTEM", "copyright", Copyright, iniPath)
                 MessageBox.Show("更新完毕!系统将自动结束,请重新登录！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Shell(Application.StartupPath + "\网站数据导入工具.exe", 1)
+                Shell(Application.StartupPath + "\网站数据导入工具.exe", AppWinStyle.NormalFocus)
                 Application.Exit()
             Else
                 MessageBox.Show("不需要更新！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
