@@ -32,8 +32,6 @@ Public Class clsMssql
         ' Query has shown the error and returns Nothing when it fails; the read stops there.
         If dt Is Nothing Then Exit Sub
 
-        Dim dt_table As DataTable
-
         For i As Integer = 0 To dt.Rows.Count - 1
             ' Builds one row per column of the named table, in definition order. Key is 'PRI' when
             ' the column is in a primary key index, Null is '1' when it is nullable, and Default
@@ -45,7 +43,7 @@ Public Class clsMssql
 "inner join sysobjects d on a.id=d.id  and  d.xtype='U' and  d.name<>'dtproperties' and d.name='" + CStr(dt.Rows(i)(0)).Replace("'", "''")
             sql += "' left join syscomments e on a.cdefault=e.id left join sysproperties g on a.id=g.id AND a.colid = g.smallid order by object_name(a.id),a.colorder"
             ' Each column list becomes its own DataTable in ds_tmp, named after the source table.
-            dt_table = Query(ds_tmp, sql, database, CStr(dt.Rows(i)(0)))
+            Query(ds_tmp, sql, database, CStr(dt.Rows(i)(0)))
         Next
 
         sql = "select name from sysobjects where type='V'and status>1"
@@ -60,7 +58,7 @@ Public Class clsMssql
 "(id = a.id) AND (name = a.name))))))) AND (xtype = 'PK'))>0 then 'PRI' else '' end) N'Key',b.name N'Type',a.length N'Len',(case when a.isnullable=1 then '1'else '' end) N'Null',isnull(e.text,'') N'Default',isnull(g.[value],'') AS N'caption' FROM  syscolumns  a left join systypes b on a.xtype=b.xusertype " + _
 "inner join sysobjects d on a.id=d.id  and  d.xtype='V' and  d.name<>'dtproperties' and d.name='" + CStr(dt.Rows(i)(0)).Replace("'", "''")
             sql += "' left join syscomments e on a.cdefault=e.id left join sysproperties g on a.id=g.id AND a.colid = g.smallid order by object_name(a.id),a.colorder"
-            dt_table = Query(ds_tmp, sql, database, CStr(dt.Rows(i)(0)))
+            Query(ds_tmp, sql, database, CStr(dt.Rows(i)(0)))
         Next
     End Sub
 

@@ -100,14 +100,13 @@ Public Class clsMssql2005
     ''' table per user table and view, named after it, with one row per column in column order.
     ''' </summary>
     Public Sub getAllTablesFields(ByVal ds_tmp As DataSet)
-        Dim _dt, _dt1 As DataTable
+        Dim _dt As DataTable
         Dim _i As Integer
         Dim _szSql As String
         Try
             ' Reset first, so tables from an earlier read cannot clash with the new names.
             ds_tmp.Reset()
             '读表名
-            _szSql = ""
             _szSql = "select name from sysobjects where type='U'"
             _dt = Query(ds_tmp, _szSql, database, "Tables")
             ' Query has shown the error and returns Nothing when it fails; the read stops there.
@@ -162,7 +161,7 @@ Public Class clsMssql2005
 
                 ' The result table takes the object's name, so DataSet table names equal SQL
                 ' Server table names.
-                _dt1 = Query(ds_tmp, _szSql, database, _dt.Rows(_i)(0))
+                Query(ds_tmp, _szSql, database, _dt.Rows(_i)(0))
             Next
 
             _szSql = "select name from sysobjects where type='V'"
@@ -214,7 +213,7 @@ Public Class clsMssql2005
                 _szSql += "ORDER   BY   "
                 _szSql += "A.ID,A.COLORDER"
 
-                _dt1 = Query(ds_tmp, _szSql, database, _dt.Rows(_i)(0))
+                Query(ds_tmp, _szSql, database, _dt.Rows(_i)(0))
             Next
 
         Catch ex As Exception

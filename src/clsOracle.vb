@@ -78,7 +78,7 @@ Public Class clsOracle
             sql = "select COLUMN_NAME as ""Field"",DATA_TYPE as ""Type"",DATA_LENGTH as ""Len"",NULLABLE as ""Null"",'' AS ""Key"", '' as ""caption"" from user_tab_columns where table_name ='" & dt.Rows(i)("TABLE_NAME").ToString().Replace("'", "''") & "'"
             ' Doubling single quotes keeps a table name that contains ' inside the string literal.
             ' The quoted aliases keep their exact case as column names.
-            Dim field_dt As System.Data.DataTable = Query(ds_tmp, sql, database, dt.Rows(i)("TABLE_NAME"))
+            Query(ds_tmp, sql, database, dt.Rows(i)("TABLE_NAME"))
         Next
         For i = 0 To dt.Rows.Count - 1
 

@@ -64,7 +64,6 @@ Public Class dlg_out
 #Region "查询"
     Private Function getDatabaseType() As String
         Dim type As String = ""
-        type = ""
         ' If several options were checked the last one would win. If none is checked the result is
         ' "".
         If mysql.Checked = True Then
@@ -236,10 +235,6 @@ Public Class dlg_out
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 
-        Dim i As Integer = 0
-        Dim dc As New DataColumn
-
-        Dim where As String = ""
         ' For Access, SelectedValue is the file path, and data_all._data_base keeps it as the
         ' database.
         data_all._data_base = database.SelectedValue
@@ -303,9 +298,6 @@ Public Class dlg_out
         Dim Node2 As New TreeNode
         Dim Node3 As New TreeNode
         Dim Node4 As New TreeNode
-        Dim Node5 As New TreeNode
-        Dim Node6 As New TreeNode
-        Dim Node7 As New TreeNode
         Node1.Text = "数据库"
         Node1.ImageIndex = 0
         Node1.SelectedImageIndex = 0

@@ -24,10 +24,6 @@ Public Class main
 
         Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
-        Dim id As Int32 = 0
-        Dim mydata As New System.Data.DataColumn
-        Dim mystr As String = ""
-
         Me._data_base = database.SelectedValue
         Me._data_ip = ip.Text.Trim
         Me._data_password = password.Text.Trim
@@ -103,8 +99,6 @@ Public Class main
         Dim mynode_order As New TreeNode
         Dim mynode_table As New TreeNode
         Dim mynode_field As New TreeNode
-        Dim mynode_tj As New TreeNode
-        Dim mynode_class As New TreeNode
 
 
         mynode_root.Text = "数据库"
@@ -190,7 +184,6 @@ Public Class main
     Private Function getDatabaseType() As String
         Dim v_type As String = ""
 
-        v_type = ""
         If mysql.Checked = True Then
             v_type = "mysql"
         End If
@@ -384,14 +377,11 @@ Public Class main
     End Function
 
     Private Sub tv_data_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tv_data.AfterSelect
-        Dim parent_table As New TreeNode
-
         Select Case tv_data.SelectedNode.Tag.ToString
 
             Case "table"
                 ImportHelpers.nowTable = tv_data.SelectedNode.Text.Trim
                 If _data_view = True Then
-                    Dim id As Int32
                     Dim sql As String = "select * from " & ImportHelpers.nowTable
                     data_all.dtdata = Query(sql, ImportHelpers.nowTable)
                     DataGridView1.DataSource = data_all.dtdata

@@ -61,14 +61,11 @@ Public Module power
     Public Sub DownFile(ByVal URL As String, ByVal Filename As String)
         Dim myrq As HttpWebRequest = HttpWebRequest.Create(URL)
         Dim myrp As HttpWebResponse = myrq.GetResponse
-        Dim totalBytes As Long = myrp.ContentLength
         Dim st As Stream = myrp.GetResponseStream
         Dim so As Stream = New FileStream(Filename, FileMode.Create)
-        Dim totalDownloadedByte As Long = 0
         Dim by As Byte() = New Byte(1024) {}
         Dim osize As Integer = st.Read(by, 0, by.Length)
         While (osize > 0)
-            totalDownloadedByte = osize + totalDownloadedByte
             Application.DoEvents()
             so.Write(by, 0, osize)
             osize = st.Read(by, 0, by.Length)
