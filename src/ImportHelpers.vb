@@ -1075,40 +1075,40 @@ Module ImportHelpers
 
     '根据access获得的字段类型转换成文字标示好保存
     Public Function datatypeStr(ByVal DATA_TYPE As Integer, ByVal CHARACTER_MAXIMUM_LENGTH As Integer) As String
-        Dim resualt As String
+        Dim result As String
 
-        ' Codes not listed here leave resualt unset, so the function returns Nothing for them.
+        ' Codes not listed here leave result unset, so the function returns Nothing for them.
         Select Case DATA_TYPE
             Case 130 '字符串
                 If CHARACTER_MAXIMUM_LENGTH = 0 Then
-                    resualt = "Text"
+                    result = "Text"
                 Else
-                    resualt = "char(" & CHARACTER_MAXIMUM_LENGTH & ")"
+                    result = "char(" & CHARACTER_MAXIMUM_LENGTH & ")"
                 End If
             Case 17
-                resualt = "tinyint"
+                result = "tinyint"
             Case 2 '短整型
-                resualt = "Smallint"
+                result = "Smallint"
             Case 3 '整型
-                resualt = "integer"
+                result = "integer"
             Case 4 '单精度型
-                resualt = "real"
+                result = "real"
             Case 5 '浮点型
-                resualt = "float"
+                result = "float"
             Case 6 '货币型
-                resualt = "money"
+                result = "money"
             Case 7 '时间日期型
-                resualt = "datetime"
+                result = "datetime"
             Case 11 '逻辑的1
-                resualt = "bit"
+                result = "bit"
             Case 72 'UNIQUEIDENTIFIER (标示符)
-                resualt = "UNIQUEIDENTIFIER"
+                result = "UNIQUEIDENTIFIER"
             Case 131 '(Decimal（小数）)
-                resualt = "DECIMAL"
+                result = "DECIMAL"
             Case 128 '(BINARY（长二进制）)
-                resualt = "BINARY"
+                result = "BINARY"
         End Select
-        Return resualt
+        Return result
     End Function
 
     ''' <summary>

@@ -27,11 +27,11 @@ Public Class clsMssql2005
 
         Try
             Dim dt As New DataTable
-            Dim ssxxgl As SqlConnection = New SqlConnection("Data Source=" & ip & ";database=" & database & ";user id=" & username & ";pwd=" & password)
-            Dim da As New SqlDataAdapter(sql, ssxxgl)
+            Dim conn As SqlConnection = New SqlConnection("Data Source=" & ip & ";database=" & database & ";user id=" & username & ";pwd=" & password)
+            Dim da As New SqlDataAdapter(sql, conn)
             da.Fill(ds1, tableName)
             dt = ds1.Tables(tableName)
-            ssxxgl.Close()
+            conn.Close()
             Return dt
         Catch ex As Exception
             MessageBox.Show(ex.StackTrace + vbCrLf + ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -230,7 +230,7 @@ Public Class clsMssql2005
         ds_tmp.Reset()
         Dim _i As Integer
         Dim _szName As String
-        Dim CodeCol As DataColumn = New DataColumn()
+        Dim col As DataColumn = New DataColumn()
         getAllTablesFields(ds_tmp)
         ' A failed read of the table list leaves no "Tables" to build on.
         If ds_tmp.Tables("Tables") Is Nothing Then Exit Sub
@@ -238,17 +238,17 @@ Public Class clsMssql2005
         ' The sysobjects query already names this column "name"; the MySQL version needs the
         ' rename.
         ds_tmp.Tables("Tables").Columns(0).ColumnName = "name"
-        CodeCol.ColumnName = "mulLanguage"
-        CodeCol.DataType = System.Type.GetType("System.Boolean")
+        col.ColumnName = "mulLanguage"
+        col.DataType = System.Type.GetType("System.Boolean")
         ' Existing rows take the default, so every object starts with mulLanguage True.
-        CodeCol.DefaultValue = True
-        ds_tmp.Tables("Tables").Columns.Add(CodeCol)
-        CodeCol = New DataColumn()
-        CodeCol.ColumnName = "type"
-        CodeCol.DataType = System.Type.GetType("System.String")
+        col.DefaultValue = True
+        ds_tmp.Tables("Tables").Columns.Add(col)
+        col = New DataColumn()
+        col.ColumnName = "type"
+        col.DataType = System.Type.GetType("System.String")
         ' Views are in "Tables" too, so they are also marked "table".
-        CodeCol.DefaultValue = "table"
-        ds_tmp.Tables("Tables").Columns.Add(CodeCol)
+        col.DefaultValue = "table"
+        ds_tmp.Tables("Tables").Columns.Add(col)
         For _i = 0 To ds_tmp.Tables("Tables").Rows.Count - 1
             _szName = ds_tmp.Tables("Tables").Rows(_i)(0)
             ImportHelpers.CreateFields(ds_tmp, _szName)

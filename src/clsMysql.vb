@@ -20,13 +20,13 @@ Public Class clsMysql
     Public Function Query(ByVal ds1 As DataSet, ByVal sql As String, ByVal database As String, ByVal tableName As String) As DataTable
 
         Try
-            Dim ssxxgl As MySqlConnection = New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & ip & ";port=" & port & ";user id=" & username & ";Password=" & password)
-            Dim da As New MySqlDataAdapter(sql, ssxxgl)
+            Dim conn As MySqlConnection = New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & ip & ";port=" & port & ";user id=" & username & ";Password=" & password)
+            Dim da As New MySqlDataAdapter(sql, conn)
             da.Fill(ds1, tableName)
             ' This writes the public dt field, not a local, so dt keeps the last table filled
             ' here. Nothing is returned on failure.
             dt = ds1.Tables(tableName)
-            ssxxgl.Close()
+            conn.Close()
             Return dt
         Catch ex As Exception
             MessageBox.Show(ex.StackTrace + vbCrLf + ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -40,10 +40,10 @@ Public Class clsMysql
 
         Try
             Dim dt As New DataTable
-            Dim ssxxgl As New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & ip & ";port=" & port & ";user id=" & username & ";Password=" & password)
-            Dim da As New MySqlDataAdapter(sql, ssxxgl)
+            Dim conn As New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & ip & ";port=" & port & ";user id=" & username & ";Password=" & password)
+            Dim da As New MySqlDataAdapter(sql, conn)
             da.Fill(dt)
-            ssxxgl.Close()
+            conn.Close()
             Return dt
         Catch ex As Exception
             MessageBox.Show(ex.StackTrace + vbCrLf + ex.Message, "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -70,31 +70,31 @@ Public Class clsMysql
     Private Function getFields(ByVal sql As String) As DataTable
         Dim tempDt As DataTable = New DataTable()
         Dim dt1 As DataTable = Query(sql)
-        Dim CodeCol As DataColumn = New DataColumn()
-        CodeCol.ColumnName = "Field"
-        CodeCol.DataType = System.Type.GetType("System.String")
-        CodeCol.DefaultValue = ""
-        tempDt.Columns.Add(CodeCol)
-        CodeCol = New DataColumn()
-        CodeCol.ColumnName = "Type"
-        CodeCol.DataType = System.Type.GetType("System.String")
-        CodeCol.DefaultValue = ""
-        tempDt.Columns.Add(CodeCol)
-        CodeCol = New DataColumn()
-        CodeCol.ColumnName = "Len"
-        CodeCol.DataType = System.Type.GetType("System.String")
-        CodeCol.DefaultValue = ""
-        tempDt.Columns.Add(CodeCol)
-        CodeCol = New DataColumn()
-        CodeCol.ColumnName = "Key"
-        CodeCol.DataType = System.Type.GetType("System.String")
-        CodeCol.DefaultValue = ""
-        tempDt.Columns.Add(CodeCol)
-        CodeCol = New DataColumn()
-        CodeCol.ColumnName = "caption"
-        CodeCol.DataType = System.Type.GetType("System.String")
-        CodeCol.DefaultValue = ""
-        tempDt.Columns.Add(CodeCol)
+        Dim col As DataColumn = New DataColumn()
+        col.ColumnName = "Field"
+        col.DataType = System.Type.GetType("System.String")
+        col.DefaultValue = ""
+        tempDt.Columns.Add(col)
+        col = New DataColumn()
+        col.ColumnName = "Type"
+        col.DataType = System.Type.GetType("System.String")
+        col.DefaultValue = ""
+        tempDt.Columns.Add(col)
+        col = New DataColumn()
+        col.ColumnName = "Len"
+        col.DataType = System.Type.GetType("System.String")
+        col.DefaultValue = ""
+        tempDt.Columns.Add(col)
+        col = New DataColumn()
+        col.ColumnName = "Key"
+        col.DataType = System.Type.GetType("System.String")
+        col.DefaultValue = ""
+        tempDt.Columns.Add(col)
+        col = New DataColumn()
+        col.ColumnName = "caption"
+        col.DataType = System.Type.GetType("System.String")
+        col.DefaultValue = ""
+        tempDt.Columns.Add(col)
 
         Dim dr As DataRow
         Dim _i As Integer
@@ -138,17 +138,17 @@ Public Class clsMysql
     Public Sub createDataset(ByVal ds_tmp As DataSet)
         Dim _i As Integer
         Dim _szName As String
-        Dim CodeCol As DataColumn = New DataColumn()
+        Dim col As DataColumn = New DataColumn()
         getAllTablesFields(ds_tmp)
         If ds_tmp.Tables("Tables") Is Nothing Then Exit Sub
         ImportHelpers.InitSet(ds_tmp, "mysql", ip, port, username, password, database, mulLanguage, codetype)
         ' SHOW TABLES names its column Tables_in_ followed by the database name; renaming it gives
         ' shared code "name".
         ds_tmp.Tables("Tables").Columns(0).ColumnName = "name"
-        CodeCol.ColumnName = "mulLanguage"
-        CodeCol.DataType = System.Type.GetType("System.Boolean")
-        CodeCol.DefaultValue = True
-        ds_tmp.Tables("Tables").Columns.Add(CodeCol)
+        col.ColumnName = "mulLanguage"
+        col.DataType = System.Type.GetType("System.Boolean")
+        col.DefaultValue = True
+        ds_tmp.Tables("Tables").Columns.Add(col)
         ' Unlike the SQL Server version, no "type" column is added.
         For _i = 0 To ds_tmp.Tables("Tables").Rows.Count - 1
             _szName = ds_tmp.Tables("Tables").Rows(_i)(0)

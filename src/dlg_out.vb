@@ -12,28 +12,28 @@ Public Class dlg_out
         End If
 
         If mysql.Checked = True Then
-            Dim tempdata2 As DataTable
-            Dim sql2 As String
-            sql2 = "SHOW DATABASES"
+            Dim tempdata As DataTable
+            Dim sql As String
+            sql = "SHOW DATABASES"
             ' Connects to the "mysql" system database only to list databases. SHOW DATABASES
             ' returns the column "Database".
-            tempdata2 = Query(sql2, "mysql", "mysql")
+            tempdata = Query(sql, "mysql", "mysql")
 
-            database.DataSource = tempdata2
+            database.DataSource = tempdata
             database.DisplayMember = "Database"
             database.ValueMember = "Database"
         End If
 
 
         If sql2005.Checked = True Then
-            Dim tempdata2 As DataTable
-            Dim sql2 As String
+            Dim tempdata As DataTable
+            Dim sql As String
             ' sp_helpdb is run against master and returns one row per database in the column
             ' "name".
-            sql2 = "sp_helpdb"
-            tempdata2 = Query(sql2, "master", "master")
+            sql = "sp_helpdb"
+            tempdata = Query(sql, "master", "master")
 
-            database.DataSource = tempdata2
+            database.DataSource = tempdata
             database.DisplayMember = "name"
             database.ValueMember = "name"
         End If
@@ -44,17 +44,17 @@ Public Class dlg_out
             If OpenFileDialog2.FileName = "" Then Exit Sub
             ' For Access the database is a file. A one-row "name" table holds its path, so
             ' SelectedValue is the path later used as the Jet Data Source.
-            Dim tempdata2 As New DataTable
+            Dim tempdata As New DataTable
             Dim cname As New DataColumn()
             cname.ColumnName = "name"
             cname.DataType = Type.GetType("System.String")
             cname.DefaultValue = ""
-            tempdata2.Columns.Add(cname)
+            tempdata.Columns.Add(cname)
             Dim row As DataRow
-            row = tempdata2.NewRow()
+            row = tempdata.NewRow()
             row.Item("name") = OpenFileDialog2.FileName
-            tempdata2.Rows.Add(row)
-            database.DataSource = tempdata2
+            tempdata.Rows.Add(row)
+            database.DataSource = tempdata
             database.DisplayMember = "name"
             database.ValueMember = "name"
         End If
@@ -83,9 +83,9 @@ Public Class dlg_out
     ''' </summary>
     Public Function Query(ByVal sql As String, ByVal database As String, ByVal tableName As String) As DataTable
         Dim result As DataTable
-        Dim DataAdapter As SqlDataAdapter
-        Dim DataAdapter2 As OleDb.OleDbDataAdapter
-        Dim DataAdapter3 As MySqlDataAdapter
+        Dim sqlAdapter As SqlDataAdapter
+        Dim oleDbAdapter As OleDb.OleDbDataAdapter
+        Dim mySqlAdapter As MySqlDataAdapter
         Try
             result = New DataTable
             Dim connectionString As String
@@ -95,8 +95,8 @@ Public Class dlg_out
 
                 connectionString = "Persist Security Info=False;database=" & database & ";server=" & ip.Text.Trim & ";port=" & port.Text.Trim & ";user id=" & username.Text.Trim & ";Password=" & password.Text.Trim
                 Dim myConn1 As New MySql.Data.MySqlClient.MySqlConnection(connectionString)
-                DataAdapter3 = New MySqlDataAdapter(sql, myConn1)
-                DataAdapter3.Fill(result)
+                mySqlAdapter = New MySqlDataAdapter(sql, myConn1)
+                mySqlAdapter.Fill(result)
                 myConn1.Close()
                 Return result
             End If
@@ -104,16 +104,16 @@ Public Class dlg_out
             If sql2005.Checked = True Then
                 connectionString = "Data Source=" & ip.Text.Trim & ";database=" & database & ";user id=" & username.Text.Trim & ";pwd=" & password.Text.Trim
                 Dim myConn1 As New SqlClient.SqlConnection(connectionString)
-                DataAdapter = New SqlDataAdapter(sql, myConn1)
-                DataAdapter.Fill(result)
+                sqlAdapter = New SqlDataAdapter(sql, myConn1)
+                sqlAdapter.Fill(result)
                 myConn1.Close()
                 Return result
             End If
             If access.Checked = True Then
                 Dim conn As New OleDb.OleDbConnection
                 conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & database
-                DataAdapter2 = New OleDb.OleDbDataAdapter(sql, conn)
-                DataAdapter2.Fill(result)
+                oleDbAdapter = New OleDb.OleDbDataAdapter(sql, conn)
+                oleDbAdapter.Fill(result)
                 conn.Close()
                 Return result
             End If
@@ -127,9 +127,9 @@ Public Class dlg_out
 
     Public Function Query(ByVal ds1 As DataSet, ByVal sql As String, ByVal database As String, ByVal tableName As String) As DataTable
         Dim result As DataTable
-        Dim DataAdapter As SqlDataAdapter
-        Dim DataAdapter2 As OleDb.OleDbDataAdapter
-        Dim DataAdapter3 As MySqlDataAdapter
+        Dim sqlAdapter As SqlDataAdapter
+        Dim oleDbAdapter As OleDb.OleDbDataAdapter
+        Dim mySqlAdapter As MySqlDataAdapter
         Try
             result = New DataTable
             Dim connectionString As String
@@ -137,10 +137,10 @@ Public Class dlg_out
 
                 connectionString = "Persist Security Info=False;database=" & database & ";server=" & ip.Text.Trim & ";port=" & port.Text.Trim & ";user id=" & username.Text.Trim & ";Password=" & password.Text.Trim
                 Dim myConn1 As New MySql.Data.MySqlClient.MySqlConnection(connectionString)
-                DataAdapter3 = New MySqlDataAdapter(sql, myConn1)
+                mySqlAdapter = New MySqlDataAdapter(sql, myConn1)
                 ' Fills into ds1 under tableName and returns that table from the set. Filling an
                 ' existing table of that name adds its rows to it.
-                DataAdapter3.Fill(ds1, tableName)
+                mySqlAdapter.Fill(ds1, tableName)
                 result = ds1.Tables(tableName)
                 myConn1.Close()
                 Return result
@@ -149,8 +149,8 @@ Public Class dlg_out
             If sql2005.Checked = True Then
                 connectionString = "Data Source=" & ip.Text.Trim & ";database=" & database & ";user id=" & username.Text.Trim & ";pwd=" & password.Text.Trim
                 Dim myConn1 As New SqlClient.SqlConnection(connectionString)
-                DataAdapter = New SqlDataAdapter(sql, myConn1)
-                DataAdapter.Fill(ds1, tableName)
+                sqlAdapter = New SqlDataAdapter(sql, myConn1)
+                sqlAdapter.Fill(ds1, tableName)
                 result = ds1.Tables(tableName)
                 myConn1.Close()
                 Return result
@@ -158,8 +158,8 @@ Public Class dlg_out
             If access.Checked = True Then
                 Dim conn As New OleDb.OleDbConnection
                 conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & database
-                DataAdapter2 = New OleDb.OleDbDataAdapter(sql, conn)
-                DataAdapter2.Fill(ds1, tableName)
+                oleDbAdapter = New OleDb.OleDbDataAdapter(sql, conn)
+                oleDbAdapter.Fill(ds1, tableName)
                 result = ds1.Tables(tableName)
                 conn.Close()
                 Return result
@@ -171,10 +171,9 @@ Public Class dlg_out
     End Function
     Public Function Query(ByVal sql As String, ByVal tableName As String) As DataTable
         Dim result As DataTable
-        Dim DataAdapter As SqlDataAdapter
-        Dim DataAdapter4 As SqlDataAdapter
-        Dim DataAdapter2 As OleDb.OleDbDataAdapter
-        Dim DataAdapter3 As MySqlDataAdapter
+        Dim sqlAdapter As SqlDataAdapter
+        Dim oleDbAdapter As OleDb.OleDbDataAdapter
+        Dim mySqlAdapter As MySqlDataAdapter
         Try
             result = New DataTable
             Dim connectionString As String
@@ -184,8 +183,8 @@ Public Class dlg_out
 
                 connectionString = "Persist Security Info=False;database=" & data_all._data_base & ";server=" & data_all._data_ip & ";port=" & data_all._data_port & ";user id=" & data_all._data_username & ";Password=" & data_all._data_password
                 Dim myConn1 As New MySql.Data.MySqlClient.MySqlConnection(connectionString)
-                DataAdapter3 = New MySqlDataAdapter(sql, myConn1)
-                DataAdapter3.Fill(result)
+                mySqlAdapter = New MySqlDataAdapter(sql, myConn1)
+                mySqlAdapter.Fill(result)
                 myConn1.Close()
                 Return result
             End If
@@ -193,16 +192,16 @@ Public Class dlg_out
 
                 connectionString = "Data Source=" & data_all._data_ip & ";database=" & data_all._data_base & ";user id=" & data_all._data_username & ";pwd=" & data_all._data_password
                 Dim myConn1 As New SqlClient.SqlConnection(connectionString)
-                DataAdapter = New SqlDataAdapter(sql, myConn1)
-                DataAdapter.Fill(result)
+                sqlAdapter = New SqlDataAdapter(sql, myConn1)
+                sqlAdapter.Fill(result)
                 myConn1.Close()
                 Return result
             End If
             If data_all._data_type = "sql2005" Then
                 connectionString = "Data Source=" & data_all._data_ip & ";database=" & data_all._data_base & ";user id=" & data_all._data_username & ";pwd=" & data_all._data_password
                 Dim myConn1 As New SqlClient.SqlConnection(connectionString)
-                DataAdapter4 = New SqlDataAdapter(sql, myConn1)
-                DataAdapter4.Fill(result)
+                sqlAdapter = New SqlDataAdapter(sql, myConn1)
+                sqlAdapter.Fill(result)
                 myConn1.Close()
                 Return result
             End If
@@ -210,8 +209,8 @@ Public Class dlg_out
             If data_all._data_type = "access" Then
                 Dim conn As New OleDb.OleDbConnection
                 conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & data_all._data_base
-                DataAdapter2 = New OleDb.OleDbDataAdapter(sql, conn)
-                DataAdapter2.Fill(result)
+                oleDbAdapter = New OleDb.OleDbDataAdapter(sql, conn)
+                oleDbAdapter.Fill(result)
                 conn.Close()
                 Return result
             End If
@@ -294,22 +293,22 @@ Public Class dlg_out
         Me.tv_data.Nodes.Clear()
         Dim i As Integer
         Dim j As Integer
-        Dim Node1 As New TreeNode
-        Dim Node2 As New TreeNode
-        Dim Node3 As New TreeNode
-        Dim Node4 As New TreeNode
-        Node1.Text = "数据库"
-        Node1.ImageIndex = 0
-        Node1.SelectedImageIndex = 0
-        Node1.Expand()
-        Node1.Tag = "root"
+        Dim mynode_root As New TreeNode
+        Dim mynode_tables As New TreeNode
+        Dim mynode_table As New TreeNode
+        Dim mynode_field As New TreeNode
+        mynode_root.Text = "数据库"
+        mynode_root.ImageIndex = 0
+        mynode_root.SelectedImageIndex = 0
+        mynode_root.Expand()
+        mynode_root.Tag = "root"
 
 
-        Node2.Text = "表"
-        Node2.ImageIndex = 1
-        Node2.SelectedImageIndex = 1
-        Node2.Expand()
-        Node2.Tag = "Tables"
+        mynode_tables.Text = "表"
+        mynode_tables.ImageIndex = 1
+        mynode_tables.SelectedImageIndex = 1
+        mynode_tables.Expand()
+        mynode_tables.Tag = "Tables"
 
         '循环table表
         Dim table As DataTable
@@ -320,48 +319,48 @@ Public Class dlg_out
         table = data_all.GetDataTableFromDataTable(table, "1=1", "name asc")
         Dim dt1 As DataTable
         For i = 0 To table.Rows.Count - 1
-            Node3 = New TreeNode
-            Node3.Text = table.Rows(i).Item(0)
-            Node3.Tag = "table"
-            Node3.ImageIndex = 1
-            Node3.SelectedImageIndex = 1
-            Node3.Checked = CBool(table.Rows(i).Item("mulLanguage"))
+            mynode_table = New TreeNode
+            mynode_table.Text = table.Rows(i).Item(0)
+            mynode_table.Tag = "table"
+            mynode_table.ImageIndex = 1
+            mynode_table.SelectedImageIndex = 1
+            mynode_table.Checked = CBool(table.Rows(i).Item("mulLanguage"))
             '循环column表
             dt1 = data_all.ds_data2.Tables(table.Rows(i).Item(0))
 
             '循环column
 
             For j = 0 To dt1.Rows.Count - 1
-                Node4 = New TreeNode
-                Node4.Text = dt1.Rows(j).Item("Field")
-                Node4.Tag = "field"
+                mynode_field = New TreeNode
+                mynode_field.Text = dt1.Rows(j).Item("Field")
+                mynode_field.Tag = "field"
                 If dt1.Rows(j).Item("is_selected") = True Then
-                    Node4.Checked = True
+                    mynode_field.Checked = True
                 Else
-                    Node4.Checked = False
+                    mynode_field.Checked = False
                 End If
                 If Not IsDBNull(dt1.Rows(j).Item("Key")) Then
 
                     ' "PRI" gets image 3 and every other key gets image 2. Image 4 is the selected
                     ' image for all fields.
                     If dt1.Rows(j).Item("Key") = "PRI" Then
-                        Node4.ImageIndex = 3
-                        Node4.SelectedImageIndex = 4
+                        mynode_field.ImageIndex = 3
+                        mynode_field.SelectedImageIndex = 4
                     Else
-                        Node4.ImageIndex = 2
-                        Node4.SelectedImageIndex = 4
+                        mynode_field.ImageIndex = 2
+                        mynode_field.SelectedImageIndex = 4
                     End If
                 Else
-                    Node4.ImageIndex = 2
-                    Node4.SelectedImageIndex = 4
+                    mynode_field.ImageIndex = 2
+                    mynode_field.SelectedImageIndex = 4
                 End If
-                Node3.Nodes.Add(Node4)
+                mynode_table.Nodes.Add(mynode_field)
             Next
-            Node2.Nodes.Add(Node3)
+            mynode_tables.Nodes.Add(mynode_table)
         Next
 
-        Node1.Nodes.Add(Node2)
-        tv_data.Nodes.Add(Node1)
+        mynode_root.Nodes.Add(mynode_tables)
+        tv_data.Nodes.Add(mynode_root)
 
     End Sub
 

@@ -307,23 +307,23 @@ Public Class main
             If OpenFileDialog2.FileName = "" Then
                 Exit Sub
             End If
-            Dim aa As DataTable
-            Dim sw As DataColumn
-            Dim sq As DataRow
+            Dim mydata As DataTable
+            Dim mycol As DataColumn
+            Dim myrow As DataRow
 
-            aa = New DataTable
-            sw = New DataColumn
+            mydata = New DataTable
+            mycol = New DataColumn
 
-            sw.ColumnName = "name"
-            sw.DataType = System.Type.GetType("System.String")
-            sw.DefaultValue = ""
-            aa.Columns.Add(sw)
-            sq = aa.NewRow
-            sq.Item("name") = OpenFileDialog2.FileName
-            aa.Rows.Add(sq)
+            mycol.ColumnName = "name"
+            mycol.DataType = System.Type.GetType("System.String")
+            mycol.DefaultValue = ""
+            mydata.Columns.Add(mycol)
+            myrow = mydata.NewRow
+            myrow.Item("name") = OpenFileDialog2.FileName
+            mydata.Rows.Add(myrow)
 
 
-            database.DataSource = aa
+            database.DataSource = mydata
             database.DisplayMember = "name"
             database.ValueMember = "name"
         End If
