@@ -373,11 +373,11 @@ Public Class dlg_out
             ' mapping rows that name a target field, in one pass. Column i of fields therefore
             ' always pairs with values(i).
             For i As Integer = 0 To dtdata.Rows.Count - 1
-                Dim field1 As String = ""
+                Dim fields As String = ""
                 Dim values As New List(Of Object)
                 For j As Integer = 0 To dt_out.Rows.Count - 1
                     If dt_out.Rows(j).Item("select") = True And dt_out.Rows(j).Item("field2").ToString <> "" Then
-                        field1 = field1 & dt_out.Rows(j).Item("field2") & ","
+                        fields = fields & dt_out.Rows(j).Item("field2") & ","
 
                         ' A non-empty "fieldValue" replaces the source cell, so every exported row
                         ' gets that same constant.
@@ -402,12 +402,12 @@ Public Class dlg_out
 
                     End If
                 Next
-                ' A source row with no selected mapping leaves field1 empty, and no insert is made
+                ' A source row with no selected mapping leaves fields empty, and no insert is made
                 ' for it.
-                If field1 <> "" Then
+                If fields <> "" Then
                     ' Drops the trailing comma, e.g. "title,body," becomes "title,body".
-                    field1 = field1.Substring(0, field1.Length - 1)
-                    ExecuteInsert(field1, values)
+                    fields = fields.Substring(0, fields.Length - 1)
+                    ExecuteInsert(fields, values)
                 End If
             Next
             MessageBox.Show("导出完成！", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)

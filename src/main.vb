@@ -95,8 +95,7 @@ Public Class main
 
 
         Dim mynode_root As New TreeNode
-        Dim mynode_store As New TreeNode
-        Dim mynode_order As New TreeNode
+        Dim mynode_tables As New TreeNode
         Dim mynode_table As New TreeNode
         Dim mynode_field As New TreeNode
 
@@ -107,11 +106,11 @@ Public Class main
         mynode_root.Expand()
         mynode_root.Tag = "root"
 
-        mynode_store.Text = "表"
-        mynode_store.ImageIndex = 1
-        mynode_store.SelectedImageIndex = 1
-        mynode_store.Expand()
-        mynode_store.Tag = "Tables"
+        mynode_tables.Text = "表"
+        mynode_tables.ImageIndex = 1
+        mynode_tables.SelectedImageIndex = 1
+        mynode_tables.Expand()
+        mynode_tables.Tag = "Tables"
 
         Dim dt1 As DataTable
         Dim dt2 As DataTable
@@ -122,14 +121,14 @@ Public Class main
         dt1 = data_all.GetDataTableFromDataTable(dt1, "1=1", "name asc")
 
         For i = 0 To dt1.Rows.Count - 1
-            mynode_order = New TreeNode
-            mynode_order.Text = dt1.Rows(i).Item(0)
+            mynode_table = New TreeNode
+            mynode_table.Text = dt1.Rows(i).Item(0)
 
-            mynode_order.Tag = "table"
+            mynode_table.Tag = "table"
 
-            mynode_order.ImageIndex = 1
-            mynode_order.SelectedImageIndex = 1
-            mynode_order.Checked = dt1.Rows(i).Item("mulLanguage")
+            mynode_table.ImageIndex = 1
+            mynode_table.SelectedImageIndex = 1
+            mynode_table.Checked = dt1.Rows(i).Item("mulLanguage")
 
             dt2 = data_all.ds_data1.Tables.Item(dt1.Rows(i).Item(0))
             '************第三级:字段
@@ -163,13 +162,13 @@ Public Class main
 
 
                 End If
-                mynode_order.Nodes.Add(mynode_field)
+                mynode_table.Nodes.Add(mynode_field)
             Next
 
-            mynode_store.Nodes.Add(mynode_order)
+            mynode_tables.Nodes.Add(mynode_table)
         Next
 
-        mynode_root.Nodes.Add(mynode_store)
+        mynode_root.Nodes.Add(mynode_tables)
 
         '----------------------------------------------------------------------
 
