@@ -12,7 +12,7 @@ Public Class clsAccess
     ''' </summary>
     Public Function Query(ByVal ds1 As DataSet, ByVal sql As String, ByVal database As String, ByVal tableName As String) As DataTable
         Try
-            Dim dt As New DataTable
+            Dim dt As DataTable
             Dim conn As New OleDbConnection
             conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & database
             Dim ad As New OleDbDataAdapter(sql, conn)

@@ -11,7 +11,7 @@ Public Class clsMssql
     ''' </summary>
     Public Function Query(ByVal ds1 As DataSet, ByVal sql As String, ByVal database As String, ByVal tableName As String) As DataTable
         Try
-            Dim dt As New DataTable
+            Dim dt As DataTable
             Dim conn As New SqlConnection("Data Source=" & ip & ";database=" & database & ";user id=" & username & ";pwd=" & password)
             Dim ad As New SqlDataAdapter(sql, conn)
             ad.Fill(ds1, tableName)

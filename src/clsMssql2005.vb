@@ -26,7 +26,7 @@ Public Class clsMssql2005
     Public Function Query(ByVal ds1 As DataSet, ByVal sql As String, ByVal database As String, ByVal tableName As String) As DataTable
 
         Try
-            Dim dt As New DataTable
+            Dim dt As DataTable
             Dim conn As SqlConnection = New SqlConnection("Data Source=" & ip & ";database=" & database & ";user id=" & username & ";pwd=" & password)
             Dim da As New SqlDataAdapter(sql, conn)
             da.Fill(ds1, tableName)

@@ -25,7 +25,7 @@ Public Class clsOracle
     Public Function Query(ByVal ds1 As DataSet, ByVal sql As String, ByVal database As String, ByVal tableName As String) As DataTable
 
         Try
-            Dim tb1 As New DataTable
+            Dim tb1 As DataTable
             Dim da As OracleDataAdapter
             Dim cn As OracleConnection
 

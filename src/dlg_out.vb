@@ -131,7 +131,6 @@ Public Class dlg_out
         Dim oleDbAdapter As OleDb.OleDbDataAdapter
         Dim mySqlAdapter As MySqlDataAdapter
         Try
-            result = New DataTable
             Dim connectionString As String
             If mysql.Checked = True Then
 

@@ -234,7 +234,7 @@ Public Class main
     Public Function Query(ByVal ds1 As System.Data.DataSet, ByVal sql As String, ByVal database As String, ByVal tableName As String) As System.Data.DataTable
 
         Try
-            Dim dt As New DataTable
+            Dim dt As DataTable
             If Me.mysql.Checked = True Then
                 Dim mycon As New MySqlConnection("Persist Security Info=False;database=" & database & ";server=" & Me.ip.Text.Trim & ";port=" & Me.port.Text.Trim & ";user id=" & Me.username.Text.Trim & ";Password=" & Me.password.Text.Trim)
                 Dim myada As New MySqlDataAdapter(sql, mycon)
